@@ -64,7 +64,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                         lblFileLoaded.Text = dlgOpenSoundFile.FileName
                     Else
                         ' Display file name with max of 47 chars
-                        lblFileLoaded.Text = "..." & Right(dlgOpenSoundFile.FileName.ToString, 47)
+                        lblFileLoaded.Text = "..." & Strings.Right(dlgOpenSoundFile.FileName.ToString, 47)
                     End If
                     lblFileType.Text = m_MELMEZASoundFileAccess.m_fileEngineType
                     lblFileMemory.Text = m_MELMEZASoundFileAccess.m_fileMemorySize
@@ -295,7 +295,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     End If
                 End Try
 
-            Case STATE_MACHINE.SCAN_CLEAR_CONSIST_STATE
+            Case STATE_MACHINE.CLEAR_CONSIST_STATE
                 ' Clear the the Consist via TIU
                 lblStatus.Text = "Clear Consist for TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
 
@@ -920,7 +920,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     lblFileName.Text = dlgOpenSoundFile.FileName
                 Else
                     ' Display the last 65 chars of the file name
-                    lblFileName.Text = "..." & Right(dlgOpenSoundFile.FileName.ToString, 65)
+                    lblFileName.Text = "..." & Strings.Right(dlgOpenSoundFile.FileName.ToString, 65)
                 End If
 
 

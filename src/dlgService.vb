@@ -1,0 +1,3 @@
+Public Class dlgService
+    Inherits System.Windows.Forms.Form
+End Class

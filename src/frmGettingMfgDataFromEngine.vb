@@ -1,0 +1,3 @@
+Public Class frmGettingMfgDataFromEngine
+    Inherits System.Windows.Forms.Form
+End Class

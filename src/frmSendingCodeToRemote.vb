@@ -1,0 +1,3 @@
+Public Class frmSendingCodeToRemote
+    Inherits System.Windows.Forms.Form
+End Class

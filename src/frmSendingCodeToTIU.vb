@@ -1,0 +1,3 @@
+Public Class frmSendingCodeToTIU
+    Inherits System.Windows.Forms.Form
+End Class

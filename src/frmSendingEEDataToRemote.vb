@@ -1,0 +1,3 @@
+Public Class frmSendingEEDataToRemote
+    Inherits System.Windows.Forms.Form
+End Class

@@ -1,0 +1,3 @@
+Public Class frmSendingSoundToEngine
+    Inherits System.Windows.Forms.Form
+End Class

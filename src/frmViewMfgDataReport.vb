@@ -1,0 +1,3 @@
+Public Class frmViewMfgDataReport
+    Inherits System.Windows.Forms.Form
+End Class
