@@ -553,7 +553,7 @@ Public Class mdiLoaderParent
 
     End Sub
     Private Sub mdiLoaderParent_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-
+        If e.CloseReason = CloseReason.ApplicationExitCall Then Exit Sub 'the Application.Exit below closes this form again
         ' With children open, the default button is No, so pressing Enter keeps the application
         ' running.
         If (MdiChildren.Length <> 0) Then                       'process any open forms

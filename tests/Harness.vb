@@ -102,7 +102,9 @@ Friend Module Ui
             For i As Integer = open.Length - 1 To 0 Step -1
                 If answers.Peek().Key.Invoke(open(i)) Then
                     unexpectedSince = Date.MaxValue
-                    answers.Dequeue().Value.Invoke(open(i))
+                    ' Acting after the tick, not inside it, lets a dialog that the action opens be answered too.
+                    Dim act As Action(Of Form) = answers.Dequeue().Value, f As Form = open(i)
+                    f.BeginInvoke(New MethodInvoker(Sub() act(f)))
                     Exit Sub
                 End If
             Next
