@@ -612,7 +612,7 @@ Partial Public Class frmSendingMfgDataToEngine
 
                 sectorMinAddress += BLOCK_SIZE
                 ' The total bar gains a fixed 256 per block no matter what BLOCK_SIZE is.
-                pbSendDataTotal.Value += 256   'Adjust for byte count, was 512
+                pbSendDataTotal.Value = Math.Min(pbSendDataTotal.Value + 256, pbSendDataTotal.Maximum)   'Adjust for byte count, was 512
                 pbSendData.Value = sectorMinAddress
                 lblProgress.Text = Convert.ToString(CInt((pbSendDataTotal.Value - pbSendDataTotal.Minimum) / (pbSendDataTotal.Maximum - pbSendDataTotal.Minimum) * 100)) & "% Complete"
                 ' Using >= means a last step that overshoots the end still finishes the sector.

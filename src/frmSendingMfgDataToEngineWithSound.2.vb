@@ -34,7 +34,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
         If (m_PresentState <> STATE_MACHINE.CANCEL_STATE) Then
             ' vbDefaultButton2 makes No the default, so pressing Enter keeps the job running.
             If MsgBox("Are you sure you want to stop" & vbNewLine & _
-                      "Sending the Serial Number Data to the Engine?", vbQuestion + vbYesNo + vbDefaultButton2) = MsgBoxResult.No Then
+                      If(m_sendMfgData, "Sending the Serial Number Data to the Engine", lblTitle.Text) & "?", vbQuestion + vbYesNo + vbDefaultButton2) = MsgBoxResult.No Then
                 ' Cancelling the close keeps the form open. Exit Sub skips the stop command, the
                 ' port release and the menu re-enable, so the port stays open and the main
                 ' window's choices stay disabled.

@@ -807,7 +807,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     m_stateRetryCount = 3
 
 
-                    m_PresentState = STATE_MACHINE.MERGE_NEW_MFG_DATA_STATE
+                    m_PresentState = If(m_sendMfgData, STATE_MACHINE.MERGE_NEW_MFG_DATA_STATE, STATE_MACHINE.CALCULATE_CHECKSUM_STATE)
 
                 Catch ex As Exception
                     ' Add to the error message.
@@ -940,7 +940,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                 pbSendDataTotal.Minimum = 0
                 'Max char address for the file, counted in bytes.
-                pbSendDataTotal.Maximum = m_EngineSerialPortAccess.m_maxCharAddress + 1
+                pbSendDataTotal.Maximum = m_EngineSerialPortAccess.m_maxCharAddress + 2
 
                 lblStartTime.Text = "Started at: " & TimeOfDay.ToShortTimeString.ToString
 
@@ -1593,7 +1593,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     m_errorMsg = ""
                     m_stateRetryCount = 3
 
-                    m_PresentState = STATE_MACHINE.APPEND_TO_FILE_STATE
+                    m_PresentState = If(m_sendMfgData, STATE_MACHINE.APPEND_TO_FILE_STATE, STATE_MACHINE.COMPLETE_STATE)
                 Catch ex As Exception
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
                     m_stateRetryCount -= 1
@@ -1636,8 +1636,8 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                 System.Media.SystemSounds.Exclamation.Play()
 
-                MsgBox("Sending the Serial Number Data and the" & vbCrLf &
-                       "Sound File to the Engine is Complete!", vbOKOnly + vbInformation)
+                MsgBox(If(m_sendMfgData, "Sending the Serial Number Data and the" & vbCrLf &
+                       "Sound File to the Engine", lblTitle.Text) & " is Complete!", vbOKOnly + vbInformation)
 
                 m_PresentState = STATE_MACHINE.CANCEL_STATE
 

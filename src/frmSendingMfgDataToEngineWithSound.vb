@@ -63,6 +63,9 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
     ''' </summary>
     Private m_engineAddress As String = Nothing
     Private m_engineAddressDisplay As String = Nothing
+    ' frmSendingSoundToEngine sets this False to leave out the serial-number half: the merge of
+    ' new data, the dealer log line and the new serial number.
+    Protected m_sendMfgData As Boolean = True
 
     ''' <summary>
     ''' The controls do not exist until InitializeComponent runs, so any setup that touches them

@@ -25,6 +25,27 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub SerialPortMenuListsThePortsAndKeepsTheOneClicked()
+        Using tiu As New StandIn("")
+            Ui.Run(Sub()
+                       Ui.Main.mnSerialPort.ShowDropDown()
+                       Dim items = Ui.Main.mnSerialPort.DropDownItems
+                       Assert.Equal("Auto Search for TIU", items(0).Text)
+                       Dim ports = items.OfType(Of ToolStripMenuItem).Skip(1).Where(Function(i) i.Visible).ToArray()
+                       Assert.Equal(My.Computer.Ports.SerialPortNames.OrderBy(Function(n) n, StringComparer.Ordinal).Select(Function(n) "Use " & n & " for TIU"),
+                                    ports.Select(Function(i) i.Text.Replace(" - unavailable", "")))
+                       Dim usb = ports.Single(Function(i) i.Text = "Use " & StandIn.Link & " for TIU")
+                       usb.PerformClick()
+                       Ui.Main.mnSerialPort.HideDropDown()
+                       Assert.Equal(StandIn.Link, Ui.Settings.ComPort)
+                       Assert.NotNull(usb.Image)
+                       Assert.Null(items(0).Image)
+                       Ui.Settings.ComPort = "Auto"
+                   End Sub)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DealerLoginCreatesTheLogChecksItAndLogsOut()
         Dim log As String = Path.Combine(Application.StartupPath, "930001.txt")
         Ui.Run(Sub()
