@@ -25,6 +25,7 @@ Module Program
         logFile = Opt("log", "")
         Engine.Init()
         Handlers.Add(AddressOf Engine.Handle)
+        Handlers.Add(AddressOf Remote.Handle)
         Handlers.Add(AddressOf TiuCode.Handle)
         ' Other parts of the device hook in here, one line each (e.g. Remote.Handle, TiuCode.Handle).
 
