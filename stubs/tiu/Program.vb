@@ -24,10 +24,10 @@ Module Program
         Next
         logFile = Opt("log", "")
         Engine.Init()
+        ' Each part of the device offers its commands to the dispatch loop below.
         Handlers.Add(AddressOf Engine.Handle)
         Handlers.Add(AddressOf Remote.Handle)
         Handlers.Add(AddressOf TiuCode.Handle)
-        ' Other parts of the device hook in here, one line each (e.g. Remote.Handle, TiuCode.Handle).
 
         Port = New SerialPort(Opt("port", "/tmp/tiu"), CInt(Opt("baud", "57600")))
         Port.ReadTimeout = SerialPort.InfiniteTimeout
