@@ -25,6 +25,27 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub HelpAboutAndServiceShowTheTitleAndVersion()
+        Ui.Run(Sub()
+                   Dim shown As New List(Of String)
+                   Dim read As Action(Of dlgAbout) = Sub(d)
+                                                         shown.Add(d.Text & "|" & d.lblInfo.Text)
+                                                         d.btnOK.PerformClick()
+                                                     End Sub
+                   Ui.OnForm(read)
+                   Ui.Main.AboutToolStripMenuItem3.PerformClick()
+                   Ui.OnForm(read)
+                   Ui.Main.ServiceToolStripMenuItem.PerformClick()
+                   Dim info = Global.PelreVel._0_betaP.My.MyProject.Application.Info
+                   Assert.Equal("MELMEZA DCS Loader", info.Title)
+                   Assert.Equal(2, shown.Count)
+                   Assert.StartsWith("About " & info.Title & "|" & info.Title & vbNewLine & "Version " & info.Version.ToString, shown(0))
+                   Assert.StartsWith("Service|", shown(1))
+                   Assert.Contains(info.Version.ToString, shown(1))
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub SerialPortMenuListsThePortsAndKeepsTheOneClicked()
         Using tiu As New StandIn("")
             Ui.Run(Sub()
