@@ -231,7 +231,8 @@ Public Class class_EngineSerialPort
         data(address * 2 + 1) = AscW(chars.Chars(1))
     End Sub
 
-    Private Function SectorStart(ByVal sector As Integer) As Integer
+    ''' <summary>The first byte address of sector, from the sector table of the engine's memory size.</summary>
+    Public Function SectorStart(ByVal sector As Integer) As Integer
         Return Convert.ToInt32(IIf(m_engineMemorySize = "2 MB", m_sectorArray2MB, m_sectorArray1MB)(sector), 16)
     End Function
 

@@ -242,9 +242,8 @@ Public Class frmGettingMfgDataFromEngine
                     ShowStatus("Determine Engine memory size")
                     m_EngineSerialPortAccess.EngineMemorySize()
                     lblEngineMemory.Text = m_EngineSerialPortAccess.m_engineMemorySize
-                    ' Sector 0 ends where entry 1 of the sector table starts (a byte address in hex).
-                    sectorEnd = CInt(Val("&H" & If(m_EngineSerialPortAccess.m_engineMemorySize = "1 MB", _
-                                                   m_EngineSerialPortAccess.m_sectorArray1MB(1), m_EngineSerialPortAccess.m_sectorArray2MB(1)).Trim))
+                    ' Sector 0 ends where sector 1 starts.
+                    sectorEnd = m_EngineSerialPortAccess.SectorStart(1)
                     pnlInstructions.Visible = False
                     grpMfgData.Visible = True
                     tmrStateMachine.Interval = 1
