@@ -1,5 +1,5 @@
 Imports System.Reflection
-''' <summary>Issue D: Send the Sound File to the Engine, Get the Serial Number Data from the Engine.</summary>
+''' <summary>Send the Sound File to the Engine, Get the Serial Number Data from the Engine.</summary>
 Public Class EngineFormsTests
 
     <Fact>

@@ -1,4 +1,4 @@
-''' <summary>Issues C and E: the remote's data to the PC and back, and code to the remote.</summary>
+''' <summary>The remote's data to the PC and back, and code to the remote.</summary>
 Public Class RemoteTests
 
     <Fact>

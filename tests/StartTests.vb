@@ -1,4 +1,4 @@
-''' <summary>Issue A: the start, Options > Appearance, the dealer login and closing the main window.</summary>
+''' <summary>The start, Options > Appearance, the dealer login and closing the main window.</summary>
 Public Class StartTests
     <Fact>
     Public Sub MainWindowOpensWithItsMenusToolstripsTitleAndFolder()

@@ -1,4 +1,4 @@
-''' <summary>Issue F: Send Code to the TIU.</summary>
+''' <summary>Send Code to the TIU.</summary>
 Public Class TiuCodeTests
 
     <Fact>
