@@ -293,23 +293,24 @@ Public Class class_EngineSerialPort
     ''' refuses the block (it came in bad), so the caller sends it again.
     ''' </summary>
     Public Sub SendTIUCodeBlock(ByVal code() As Byte, ByVal address As Integer, ByVal count As Integer)
-        Dim sum As Integer = 0
-        For i As Integer = address To address + count - 1
-            sum += code(i)
-        Next
-        If Ask("CB " & Hex6(address) & " " & Hex(sum And &HFF).PadLeft(2, "0"c) & " " & BitConverter.ToString(code, address, count).Replace("-", "")) <> " okay" Then
+        If Ask("CB " & Hex6(address) & " " & Hex(ByteSum(code, address, count) And &HFF).PadLeft(2, "0"c) & " " & BitConverter.ToString(code, address, count).Replace("-", "")) <> " okay" Then
             Throw New ApplicationException("The TIU refused the code block at " & Hex(address))
         End If
     End Sub
 
     ''' <summary>CE: the TIU checks the length and the 16-bit sum of all the code it got.</summary>
     Public Sub EndTIUCodeLoad(ByVal code() As Byte)
-        Dim sum As Integer = 0
-        For Each b As Byte In code
-            sum = (sum + b) And &HFFFF
-        Next
-        SendAndResponseLine("CE " & Hex6(code.Length) & " " & Hex(sum).PadLeft(4, "0"c), " okay")
+        SendAndResponseLine("CE " & Hex6(code.Length) & " " & Hex(ByteSum(code, 0, code.Length) And &HFFFF).PadLeft(4, "0"c), " okay")
     End Sub
+
+    ''' <summary>The sum of count bytes of code from address, for CB's and CE's checks.</summary>
+    Private Function ByteSum(ByVal code() As Byte, ByVal address As Integer, ByVal count As Integer) As Integer
+        Dim sum As Integer = 0
+        For i As Integer = address To address + count - 1
+            sum += code(i)
+        Next
+        Return sum
+    End Function
 
     ''' <summary>CR: the TIU restarts on its new code.</summary>
     Public Sub RestartTIU()

@@ -42,11 +42,7 @@ Module Remote
     End Function
 
     Private Function Checksum(ByVal packet() As Byte) As Byte
-        Dim sum As Integer = 0
-        For i As Integer = 0 To 35
-            sum += packet(i)
-        Next
-        Return CByte(sum And &HFF)
+        Return CByte(TiuCode.Sum(packet.Take(36)) And &HFF)
     End Function
 
     Private Sub SendPacket(ByVal address As Integer)

@@ -51,7 +51,7 @@ Module TiuCode
         Return True
     End Function
 
-    Private Function Sum(ByVal data As IEnumerable(Of Byte)) As Integer
+    Public Function Sum(ByVal data As IEnumerable(Of Byte)) As Integer
         Dim total As Integer = 0
         For Each b As Byte In data
             total += b
