@@ -21,9 +21,10 @@ Public Class class_MELMEZASoundFile
 
     Public Sub ConvertFile(ByVal FileName As String)
         Dim fileData() As Byte = My.Computer.FileSystem.ReadAllBytes(FileName)
-        ' This minimum also keeps offsets &H22 and &H1917 in range.
-        If fileData.Length < &H8000I Then
-            'File to small, not a sound byte: Throw a error and abort further execution'
+        ' This minimum also keeps offsets &H22 and &H1917 in range, and the maximum is the 2 MB
+        ' that m_dataCharSet holds.
+        If fileData.Length < &H8000I OrElse fileData.Length * 2 > m_dataCharSet.Length Then
+            'File too small or too big, not a sound file: Throw a error and abort further execution'
             Throw New ApplicationException("File size incorrect")
         End If
 

@@ -14,12 +14,14 @@ Public Class dlgDealerInit
                 ' serial at 70000.
                 My.Computer.FileSystem.WriteAllText(m_newFileName, String.Empty, False)
             ElseIf rbCopyFile.Checked Then
-                Dim fileList As System.Collections.ObjectModel.ReadOnlyCollection(Of String)
-                'Find the file in the "old" Directory
-                fileList = My.Computer.FileSystem.GetFiles("C:\Program Files\MELMEZA DCS Loader\", FileIO.SearchOption.SearchAllSubDirectories, m_newDealerNumber + ".txt")
-                ' Only a single match is copied directly; none or several fall through to asking
-                ' the user.
-                If fileList.Count = 1 Then
+                Dim fileList As System.Collections.ObjectModel.ReadOnlyCollection(Of String) = Nothing
+                'Find the file in the "old" Directory, where there is one
+                If My.Computer.FileSystem.DirectoryExists("C:\Program Files\MELMEZA DCS Loader\") Then
+                    fileList = My.Computer.FileSystem.GetFiles("C:\Program Files\MELMEZA DCS Loader\", FileIO.SearchOption.SearchAllSubDirectories, m_newDealerNumber + ".txt")
+                End If
+                ' Only a single match is copied directly; no folder, none or several fall through
+                ' to asking the user.
+                If fileList IsNot Nothing AndAlso fileList.Count = 1 Then
                     My.Computer.FileSystem.CopyFile(fileList(0).ToString, m_newFileName)
                 Else
                     dlgCopyFile.FileName = m_newDealerNumber + ".txt"

@@ -35,10 +35,14 @@ Public Class frmAutoSearchForTIU
             End If
         End If
 
-        ' Send "H9" followed by a carriage return while the port is still open, then release the
-        ' port.
+        ' Send "H9" and a carriage return, which WriteLine follows with the port's line feed, while
+        ' the port is still open, then release the port.
         If m_EngineSerialPortAccess.m_comPort.IsOpen Then
-            m_EngineSerialPortAccess.m_comPort.WriteLine("H9" & ControlChars.Cr)
+            Try
+                m_EngineSerialPortAccess.m_comPort.WriteLine("H9" & ControlChars.Cr)
+            Catch ex As Exception
+                ' A dropped link cannot take the H9; the port is still closed below.
+            End Try
             m_EngineSerialPortAccess.m_comPort.Close()
         End If
 
@@ -83,7 +87,7 @@ Public Class frmAutoSearchForTIU
                         comPortsCount = My.Computer.Ports.SerialPortNames.Count - 1
                     Else
                         comPortsCount -= 1
-                        If comPortsCount < 0 Then
+                        If comPortsCount < 0 OrElse comPortsCount >= My.Computer.Ports.SerialPortNames.Count Then
                             comPortsCount = My.Computer.Ports.SerialPortNames.Count - 1
                         End If
                     End If

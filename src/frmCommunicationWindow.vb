@@ -33,7 +33,11 @@ Public Class frmCommunicationWindow
         If SerialPortAccess.IsOpen Then
             ' This goes out before Close while the port is still open. WriteLine adds the port's
             ' NewLine, which is a line feed unless set elsewhere, so the line ends in CR then LF.
-            SerialPortAccess.WriteLine("H9" & vbCr)
+            Try
+                SerialPortAccess.WriteLine("H9" & vbCr)
+            Catch ex As Exception
+                ' A dropped link cannot take the H9; the port is still closed below.
+            End Try
             SerialPortAccess.Close()
         End If
         'Enable Main Form Access via the toolstrip...Bypasses the grayed out controls.
@@ -73,10 +77,11 @@ Public Class frmCommunicationWindow
                 Me.Update()
                 Try
                     ' ReadExisting returns only what is buffered, often an empty string, and is
-                    ' polled every 10 ms tick. Read errors are dropped and polling carries on.
+                    ' polled every 10 ms tick. A read error is shown, and Retry opens the port again.
                     txtReceive.Text += SerialPortAccess.ReadExisting
                 Catch ex As Exception
-
+                    ErrorBox("Unable to read from the serial port." + vbCrLf + ex.Message, True)
+                    If m_PresentState <> STATE_MACHINE.CANCEL_STATE Then m_PresentState = STATE_MACHINE.OPEN_PORT_STATE
                 End Try
             Case STATE_MACHINE.CANCEL_STATE
                 Me.Close()

@@ -93,7 +93,11 @@ Public Class frmGettingMfgDataFromEngine
             End If
         End If
         If m_EngineSerialPortAccess.m_comPort.IsOpen Then
-            m_EngineSerialPortAccess.m_comPort.WriteLine("H9" & vbCr)
+            Try
+                m_EngineSerialPortAccess.m_comPort.WriteLine("H9" & vbCr)
+            Catch ex As Exception
+                ' A dropped link cannot take the H9; the port is still closed below.
+            End Try
             m_EngineSerialPortAccess.m_comPort.Close()
         End If
         mdiLoaderParent.EnableChoices(True)
@@ -147,7 +151,7 @@ Public Class frmGettingMfgDataFromEngine
                     Else
                         ' Last port first, wrapping round, as the sibling forms walk them.
                         portIndex -= 1
-                        If portIndex < 0 Then portIndex = My.Computer.Ports.SerialPortNames.Count - 1
+                        If portIndex < 0 OrElse portIndex >= My.Computer.Ports.SerialPortNames.Count Then portIndex = My.Computer.Ports.SerialPortNames.Count - 1
                         m_PresentState = STATE_MACHINE.OPEN_PORT_STATE
                     End If
 

@@ -49,7 +49,11 @@ Public Class frmGettingSoundFromEngine
         If (m_EngineSerialPortAccess.m_comPort.IsOpen) Then
             ' "H9" is sent while the port is still open, because nothing more can be sent once it
             ' is closed.
-            m_EngineSerialPortAccess.m_comPort.WriteLine("H9" & vbCr)
+            Try
+                m_EngineSerialPortAccess.m_comPort.WriteLine("H9" & vbCr)
+            Catch ex As Exception
+                ' A dropped link cannot take the H9; the port is still closed below.
+            End Try
             m_EngineSerialPortAccess.m_comPort.Close()
         End If
 
@@ -160,7 +164,7 @@ Public Class frmGettingSoundFromEngine
                         present_com_port = My.Computer.Ports.SerialPortNames.Count - 1
                     Else
                         present_com_port = present_com_port - 1
-                        If (present_com_port < 0) Then
+                        If (present_com_port < 0 OrElse present_com_port >= My.Computer.Ports.SerialPortNames.Count) Then
                             present_com_port = My.Computer.Ports.SerialPortNames.Count - 1
                         End If
                     End If

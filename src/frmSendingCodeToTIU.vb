@@ -43,7 +43,11 @@ Public Class frmSendingCodeToTIU
         End If
 
         If (m_EngineSerialPortAccess.m_comPort.IsOpen) Then
-            m_EngineSerialPortAccess.m_comPort.WriteLine("H9" & vbCr)
+            Try
+                m_EngineSerialPortAccess.m_comPort.WriteLine("H9" & vbCr)
+            Catch ex As Exception
+                ' A dropped link cannot take the H9; the port is still closed below.
+            End Try
             m_EngineSerialPortAccess.m_comPort.Close()
         End If
 
@@ -88,7 +92,7 @@ Public Class frmSendingCodeToTIU
                 Else
                     ' Ports are tried from the last name down to the first, then around again.
                     present_com_port -= 1
-                    If (present_com_port < 0) Then
+                    If (present_com_port < 0 OrElse present_com_port >= My.Computer.Ports.SerialPortNames.Count) Then
                         present_com_port = My.Computer.Ports.SerialPortNames.Count - 1
                     End If
                     m_PresentState = STATE_MACHINE.OPEN_PORT_STATE

@@ -88,7 +88,7 @@ Public Class frmSendingEEDataToRemote
                         COM_PORT = My.Computer.Ports.SerialPortNames.Count - 1
                     Else
                         COM_PORT = COM_PORT - 1
-                        If COM_PORT < 0 Then
+                        If COM_PORT < 0 OrElse COM_PORT >= My.Computer.Ports.SerialPortNames.Count Then
                             COM_PORT = My.Computer.Ports.SerialPortNames.Count - 1
                         End If
                     End If

@@ -21,7 +21,11 @@ Partial Public Class frmSendingMfgDataToEngine
         End If
         If m_EngineSerialPortAccess.m_comPort.IsOpen = True Then
             ' This must be written before Close, because a closed port cannot send it.
-            m_EngineSerialPortAccess.m_comPort.WriteLine("H9" & vbCr)        'put engine back into 'advance to maint state'
+            Try
+                m_EngineSerialPortAccess.m_comPort.WriteLine("H9" & vbCr)        'put engine back into 'advance to maint state'
+            Catch ex As Exception
+                ' A dropped link cannot take the H9; the port is still closed below.
+            End Try
             m_EngineSerialPortAccess.m_comPort.Close()
         End If
         ' This runs whether or not the port was open, so the main window's choices come back even

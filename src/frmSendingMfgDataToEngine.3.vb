@@ -73,7 +73,7 @@ Partial Public Class frmSendingMfgDataToEngine
                         portNumber = My.Computer.Ports.SerialPortNames.Count - 1
                     Else
                         portNumber -= 1
-                        If (portNumber < 0) Then
+                        If (portNumber < 0 OrElse portNumber >= My.Computer.Ports.SerialPortNames.Count) Then
                             portNumber = My.Computer.Ports.SerialPortNames.Count - 1
                         End If
                     End If
@@ -608,6 +608,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     m_EngineSerialPortAccess.m_comPort.Write(m_EngineSerialPortAccess.m_byteCharArray, sectorMinAddress, BLOCK_SIZE)       'Send next block
                 Catch ex As Exception
                     ErrorBox(ex.Message, True)     'Dangerous.  Lost connection with TIU
+                    Exit Select                     'The block is sent again after Retry
                 End Try
 
                 sectorMinAddress += BLOCK_SIZE
@@ -809,14 +810,12 @@ Partial Public Class frmSendingMfgDataToEngine
                 Me.Update()
                 lblPowerWarning.Visible = False
 
-                ' The state moves to COMPLETE before the log is written, so a failing WriteMfgData
-                ' never repeats the append. One failure only drops m_stateRetryCount from 3 to 2,
-                ' so the text goes into m_errorMsg without reaching ErrorBox, and completion
-                ' follows on the next tick.
-                m_PresentState = STATE_MACHINE.COMPLETE_STATE
-
+                ' The state moves to COMPLETE only once the log is written. A failing WriteMfgData
+                ' writes nothing, so the next tick appends again, and after three failures
+                ' ErrorBox offers Retry or Cancel.
                 Try
                     WriteMfgData()
+                    m_PresentState = STATE_MACHINE.COMPLETE_STATE
                 Catch ex As Exception
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
                     m_stateRetryCount -= 1

@@ -321,7 +321,7 @@ Partial Public Class frmSendingMfgDataToEngine
 			strData &= Me.txtEngineName.Text.Trim & vbTab 	   ' Mfg Locomotive Name
 			strData &= Me.txtPCBRevData.Text.Trim & vbTab 	   ' Mfg PCB Revision Code (like 010a)
 			strData &= Me.txtSoundFilename.Text.Trim & vbTab 	 ' Mfg Engine Quality Filename:
-			strData &= Str(Now.Year) & "/" & Str(Now.Month).Trim.PadLeft(2, "0") & "/" & Str(Now.Day).Trim.PadLeft(2, "0") & vbTab
+			strData &= Str(Now.Year).Trim & "/" & Str(Now.Month).Trim.PadLeft(2, "0") & "/" & Str(Now.Day).Trim.PadLeft(2, "0") & vbTab
 
 
 			strData &= Me.txtDSPFilename.Text.Trim & vbTab    	 ' Mfg Codename (DSP Filename)

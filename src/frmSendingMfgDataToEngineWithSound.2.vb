@@ -50,7 +50,11 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
         If m_EngineSerialPortAccess.m_comPort.IsOpen Then
             ' The stop command must be written before Close, because nothing can be sent once the
             ' port is closed.
-            m_EngineSerialPortAccess.m_comPort.WriteLine("H9" & vbCr)
+            Try
+                m_EngineSerialPortAccess.m_comPort.WriteLine("H9" & vbCr)
+            Catch ex As Exception
+                ' A dropped link cannot take the H9; the port is still closed below.
+            End Try
             m_EngineSerialPortAccess.m_comPort.Close()
         End If
 

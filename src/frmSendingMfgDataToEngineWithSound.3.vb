@@ -140,7 +140,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                         portIndex = My.Computer.Ports.SerialPortNames.Count - 1
                     Else
                         portIndex = portIndex - 1
-                        If portIndex < 0 Then
+                        If portIndex < 0 OrElse portIndex >= My.Computer.Ports.SerialPortNames.Count Then
                             portIndex = My.Computer.Ports.SerialPortNames.Count - 1
                         End If
                     End If
@@ -531,6 +531,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     End If
 
                 Catch ex As Exception
+                    m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
                     m_stateRetryCount -= 1
 
                     If m_stateRetryCount <= 0 Then
@@ -1057,7 +1058,9 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     ' sectorCharIndex, so the form keeps handling messages between blocks.
                     m_EngineSerialPortAccess.m_comPort.Write(m_MELMEZASoundFileAccess.m_dataCharSet, sectorCharIndex, BLOCK_SIZE)
                 Catch ex As Exception
-                    ErrorBox(m_errorMsg, True)
+                    ' The block is sent again after Retry, so the index does not move.
+                    ErrorBox(ex.Message, True)
+                    Exit Select
                 End Try
 
                 sectorCharIndex = sectorCharIndex + BLOCK_SIZE
@@ -1610,12 +1613,11 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 lblPowerWarning.Visible = False
-                ' COMPLETE_STATE is set before WriteMfgData runs, and the catch below does not
-                ' change the state. A failure is recorded and counted, but it does not make
-                ' WriteMfgData run again.
-                m_PresentState = STATE_MACHINE.COMPLETE_STATE
+                ' COMPLETE_STATE is set only once WriteMfgData has written the log line. A failure
+                ' is recorded and counted, and the next tick writes it again.
                 Try
                     WriteMfgData()
+                    m_PresentState = STATE_MACHINE.COMPLETE_STATE
 
                 Catch ex As Exception
 

@@ -292,7 +292,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
             strLineData &= txtSoundFilename.Text.Trim & vbTab
 
-            strLineData &= Str(Now.Year) & "/" & Str(Now.Month).Trim.PadLeft(2, "0"c) & "/" & Str(Now.Day).Trim.PadLeft(2, "0"c) & vbTab
+            strLineData &= Str(Now.Year).Trim & "/" & Str(Now.Month).Trim.PadLeft(2, "0"c) & "/" & Str(Now.Day).Trim.PadLeft(2, "0"c) & vbTab
 
             strLineData &= txtDSPFilename.Text.Trim & vbTab
 

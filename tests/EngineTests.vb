@@ -78,6 +78,81 @@ Public Class EngineTests
         File.Delete(soundFile)
     End Sub
 
+    <Theory, InlineData(False), InlineData(True)>
+    Public Sub ALogLineThatCannotBeWrittenIsReportedAndTheSerialIsKept(ByVal withSound As Boolean)
+        Dim soundFile As String = Path.GetTempFileName
+        File.WriteAllBytes(soundFile, StandIn.SoundImage("5V", 1))
+        Using tiu As New StandIn("--load " & soundFile)
+            RunLoggedIn(Sub()
+                            Directory.CreateDirectory(LogFile)
+                            Try
+                                If withSound Then Ui.Main.mnSendMfgDataToEngineWithSound.PerformClick() Else Ui.Main.mnSendMfgDataToEngine.PerformClick()
+                                Dim form As Form = If(withSound, CType(Ui.Child(Of frmSendingMfgDataToEngineWithSound)(), Form), Ui.Child(Of frmSendingMfgDataToEngine)())
+                                Dim click = Sub(name As String) DirectCast(form.Controls.Find(name, True).Single, Button).PerformClick()
+                                Fill(form, "62701")
+                                click("btnOKDataEntry")
+                                If withSound Then StandIn.ChooseFile(soundFile)
+                                Ui.Answer("Cancel")
+                                click("btnStartTIUSearch")
+                                Ui.PumpUntil(Function() form.IsDisposed, 300)
+                                Assert.Contains("System Error #1", Ui.Messages.Last)
+                                Assert.DoesNotContain(Ui.Messages, Function(m) m.Contains("Complete!"))
+                                Assert.Equal("70010", Ui.Settings.LastSerialNumber)
+                            Finally
+                                Directory.Delete(LogFile)
+                            End Try
+                        End Sub)
+        End Using
+        File.Delete(soundFile)
+    End Sub
+
+    <Fact>
+    Public Sub ClosingAfterTheLinkDroppedClosesThePortAndGivesTheChoicesBack()
+        Using tiu As New StandIn("")
+            RunLoggedIn(Sub()
+                            Ui.Main.mnSendMfgDataToEngine.PerformClick()
+                            Dim form As frmSendingMfgDataToEngine = Ui.Child(Of frmSendingMfgDataToEngine)()
+                            Fill(form, "62701")
+                            form.btnOKDataEntry.PerformClick()
+                            form.btnStartTIUSearch.PerformClick()
+                            Ui.PumpUntil(Function() tiu.Commands.Contains("X0"), 60)
+                            ' Between two steps, as when the cable is pulled and then the form closed.
+                            form.tmrStateMachine.Enabled = False
+                            tiu.Unplug()
+                            Dim port As IO.Ports.SerialPort = DirectCast(form.GetType.GetField("m_EngineSerialPortAccess", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(form), class_EngineSerialPort).m_comPort
+                            Assert.True(port.IsOpen)
+                            Ui.Answer("Yes")
+                            form.Close()
+                            Assert.True(form.IsDisposed)
+                            Assert.False(port.IsOpen)
+                            Assert.True(Ui.Main.MenuStrip.Enabled)
+                        End Sub)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheCommunicationsWindowShowsALostLink()
+        Using tiu As New StandIn("")
+            Ui.Run(Sub()
+                       Ui.Settings.ComPort = StandIn.Link
+                       Try
+                           Dim form As New frmCommunicationWindow With {.MdiParent = Ui.Main}
+                           ' Under Mono the window's read waits for data, so the cable is pulled from another thread.
+                           Threading.Tasks.Task.Run(Sub()
+                                                        Threading.Thread.Sleep(2000)
+                                                        tiu.Unplug()
+                                                    End Sub)
+                           form.Show()
+                           Ui.Answer("Cancel")
+                           Ui.PumpUntil(Function() form.IsDisposed, 20)
+                           Assert.Contains("Unable to read from the serial port.", Ui.Messages.Single)
+                       Finally
+                           Ui.Settings.ComPort = "Auto"
+                       End Try
+                   End Sub)
+        End Using
+    End Sub
+
     <Theory, InlineData(0, "No Engine was found"), InlineData(2, "Multiple Engines (2)")>
     Public Sub SerialNumberJobStopsUnlessOneEngineIsOnTheTrack(ByVal engines As Integer, ByVal message As String)
         Using tiu As New StandIn("--engines " & engines)

@@ -46,6 +46,8 @@ Friend Module Ui
                      Try
                          If answerTimer Is Nothing Then
                              answerTimer = New System.Windows.Forms.Timer With {.Interval = 50, .Enabled = True}
+                             ' An exception that escapes an event is recorded, where Mono would wait on its dialog.
+                             AddHandler Application.ThreadException, Sub(s, e) Messages.Add("UNHANDLED: " & e.Exception.Message)
                          End If
                          answers.Clear()
                          Messages.Clear()
@@ -85,7 +87,7 @@ Friend Module Ui
         Return CStr(f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
     End Function
 
-    Private Sub Press(ByVal f As Form, ByVal button As String)
+    Public Sub Press(ByVal f As Form, ByVal button As String)
         Messages.Add(MessageText(f))
         For Each b As Button In f.Controls.OfType(Of Button)()
             If b.Text.Replace("&", "") = button Then

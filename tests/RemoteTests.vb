@@ -16,6 +16,44 @@ Public Class RemoteTests
     End Sub
 
     <Fact>
+    Public Sub TheSearchGoesOnWhenPortsAreUnpluggedDuringIt()
+        Dim imageFile As String = NewImage(17), saved As String = Path.Combine(Path.GetTempPath, Guid.NewGuid.ToString("N") & ".txt")
+        Dim others() As String = {"/dev/ttyUSB81", "/dev/ttyUSB82", "/dev/ttyUSB83", "/dev/ttyUSB84"}
+        Dim ln = Sub(target As String, name As String) Process.Start("ln", "-sfn " & target & " " & name).WaitForExit()
+        ' The stand-in's port is plugged in only after the search has begun on four others.
+        Using tiu As New StandIn("--link /tmp/remote-unplugged --remote-image " & imageFile)
+            Try
+                For Each name As String In others
+                    ln("/dev/null", name)
+                Next
+                Ui.Run(Sub()
+                           Ui.Main.mnGetEEDataFromTheRemote.PerformClick()
+                           Dim form As frmGettingEEDataFromRemote = Ui.Child(Of frmGettingEEDataFromRemote)()
+                           Ui.Answer("OK")
+                           StandIn.ChooseFile(saved)
+                           Ui.OnForm(Function(f) f.GetType.Name = "MessageBoxForm",
+                                     Sub(f)
+                                         ln("/tmp/remote-unplugged", Link)
+                                         Array.ForEach(others, AddressOf File.Delete)
+                                         Ui.Press(f, "OK")
+                                     End Sub)
+                           Ui.Answer("OK")
+                           form.btnStartTIUSearch.PerformClick()
+                           Ui.PumpUntil(Function() form.IsDisposed, 300)
+                           Assert.StartsWith("WARNING: Unable to search for TIU on /dev/ttyUSB8", Ui.Messages(1))
+                           Assert.Equal({Tether, "Getting EE Data from Remote Complete!"}, {Ui.Messages(0), Ui.Messages(2)})
+                       End Sub)
+            Finally
+                Array.ForEach(others, AddressOf File.Delete)
+                File.Delete(Link)
+            End Try
+        End Using
+        Assert.Equal(File.ReadAllBytes(imageFile), File.ReadAllBytes(saved))
+        File.Delete(imageFile)
+        File.Delete(saved)
+    End Sub
+
+    <Fact>
     Public Sub ABadChecksumIsRefusedAndReadAgainAndTheUploadEndsAtFFFF()
         Dim imageFile As String = NewImage(13), saved As String = Path.Combine(Path.GetTempPath, Guid.NewGuid.ToString("N") & ".txt")
         Using tiu As New StandIn(Own & "--remote-image " & imageFile & " --remote-bad-packet 10")

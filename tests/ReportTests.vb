@@ -6,9 +6,9 @@ Public Class ReportTests
         ' Two lines as WriteMfgData writes them: 19 tab-separated fields, CR/LF at the end.
         Dim lines() As String = {
             String.Join(vbTab, "70001", number, "1234567", number & "2601051234567" & "70001", "3001", "Union Pacific", "Big Boy",
-                        "010a", "bigboy.snd", " 2026/01/05", "dsp1.bin", "Ann Lee", "1 Main St", "", "Springfield", "IL", "62701", "555-0100", "ann@example.com"),
+                        "010a", "bigboy.snd", "2026/01/05", "dsp1.bin", "Ann Lee", "1 Main St", "", "Springfield", "IL", "62701", "555-0100", "ann@example.com"),
             String.Join(vbTab, "70002", number, "7654321", number & "2601067654321" & "70002", "42", "Santa Fe", "", "011b", "",
-                        " 2026/01/06", "dsp2.bin", "Bo Ray", "2 Elm St", "Apt 3", "Topeka", "KS", "66601", "555-0199", "")}
+                        "2026/01/06", "dsp2.bin", "Bo Ray", "2 Elm St", "Apt 3", "Topeka", "KS", "66601", "555-0199", "")}
         Ui.Run(Sub()
                    Try
                        Ui.Settings.DealerNumber = number

@@ -34,9 +34,14 @@ Friend Class StandIn
         End Get
     End Property
 
-    Public Sub Dispose() Implements IDisposable.Dispose
+    ''' <summary>Stops the stand-in as a pulled cable would: a port the program holds stays open, but its link is gone.</summary>
+    Public Sub Unplug()
         Process.Start("kill", "-TERM " & proc.Id).WaitForExit()
         proc.WaitForExit(10000)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Unplug()
         Directory.Delete(Dir, True)
     End Sub
 

@@ -68,7 +68,7 @@ Public Class StartTests
 
     <Fact>
     Public Sub DealerLoginCreatesTheLogChecksItAndLogsOut()
-        Dim log As String = Path.Combine(Application.StartupPath, "930001.txt")
+        Dim log As String = Path.Combine(Application.StartupPath, "930001.txt"), old As String = Path.GetTempFileName
         Ui.Run(Sub()
                    Try
                        Ui.OnForm(Of dlgDealerLogin)(Sub(d) Login(d, "919999"))
@@ -102,8 +102,28 @@ Public Class StartTests
                        Ui.Main.mnLogin.PerformClick()
                        Assert.StartsWith("That Dealer Number File Format is Invalid.", Ui.Messages.Last)
                        Assert.Equal("", Ui.Settings.DealerNumber)
+
+                       ' Copy, where the older version's folder is missing: the user locates the old log.
+                       File.Delete(log)
+                       File.WriteAllText(old, "a" & vbTab & "b" & vbTab & "c" & vbTab & "930001 01/02/26 0000 70123" & vbCrLf)
+                       Ui.OnForm(Of dlgDealerLogin)(Sub(d)
+                                                        Login(d, "930001")
+                                                        d.btnCancel.PerformClick()
+                                                    End Sub)
+                       Ui.OnForm(Of dlgDealerInit)(Sub(d)
+                                                       d.rbCopyFile.Checked = True
+                                                       d.OK_Button.PerformClick()
+                                                   End Sub)
+                       StandIn.ChooseFile(old)
+                       Ui.Main.mnLogin.PerformClick()
+                       Assert.Equal(File.ReadAllText(old), File.ReadAllText(log))
+                       Ui.OnForm(Of dlgDealerLogin)(Sub(d) Login(d, "930001"))
+                       Ui.Main.mnLogin.PerformClick()
+                       Assert.Equal("70123", Ui.Settings.LastSerialNumber)
+                       Ui.Main.mnLogin.PerformClick()
                    Finally
                        File.Delete(log)
+                       File.Delete(old)
                    End Try
                End Sub)
     End Sub
