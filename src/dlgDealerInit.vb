@@ -16,8 +16,9 @@ Public Class dlgDealerInit
             ElseIf rbCopyFile.Checked Then
                 Dim fileList As System.Collections.ObjectModel.ReadOnlyCollection(Of String) = Nothing
                 'Find the file in the "old" Directory, where there is one
-                If My.Computer.FileSystem.DirectoryExists("C:\Program Files\MELMEZA DCS Loader\") Then
-                    fileList = My.Computer.FileSystem.GetFiles("C:\Program Files\MELMEZA DCS Loader\", FileIO.SearchOption.SearchAllSubDirectories, m_newDealerNumber + ".txt")
+                Dim oldFolder As String = "C:\Program Files\MELMEZA DCS Loader\"
+                If My.Computer.FileSystem.DirectoryExists(oldFolder) Then
+                    fileList = My.Computer.FileSystem.GetFiles(oldFolder, FileIO.SearchOption.SearchAllSubDirectories, m_newDealerNumber + ".txt")
                 End If
                 ' Only a single match is copied directly; no folder, none or several fall through
                 ' to asking the user.
