@@ -4,7 +4,7 @@
 ''' </summary>
 Public Class dlgDealerLogin
 
-    Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
+    Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
 
         Dim foundFile As String = Nothing
 
@@ -93,7 +93,7 @@ Public Class dlgDealerLogin
         mtxtLoginNumber.Focus()
     End Sub
 
-    Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
+    Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
 
         DialogResult = Windows.Forms.DialogResult.Cancel
         Me.Close()

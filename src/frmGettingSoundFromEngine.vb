@@ -708,7 +708,7 @@ Public Class frmGettingSoundFromEngine
         Me.Cursor = Cursors.Default
     End Sub
 
-    Private Sub LinkLabel1_LinkClicked(sender As System.Object, e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkDetails.LinkClicked
+    Private Sub lnkDetails_LinkClicked(sender As System.Object, e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkDetails.LinkClicked
 
         If clbStatus.Visible Then
             clbStatus.Visible = False

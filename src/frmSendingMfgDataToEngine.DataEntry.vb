@@ -56,7 +56,7 @@ Partial Public Class frmSendingMfgDataToEngine
 	' Description:  This procedure processes a click to the Link Label
 	' for display Mfg status 
 	'-------------------------------------------------------------------
-	Private Sub LinkLabel1_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkDetails.LinkClicked
+	Private Sub lnkDetails_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkDetails.LinkClicked
 		' Each click toggles whether the status list is shown.
 		If clbStatus.Visible Then
 			clbStatus.Visible = False

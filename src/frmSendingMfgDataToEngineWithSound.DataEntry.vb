@@ -65,7 +65,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
 #Region " Control Events "
 
-    Private Sub LinkLabel1_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkDetails.LinkClicked
+    Private Sub lnkDetails_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkDetails.LinkClicked
         ' The link only shows or hides the status list. The state machine is not touched.
         If clbStatus.Visible = True Then
             clbStatus.Visible = False

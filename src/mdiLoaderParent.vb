@@ -11,7 +11,7 @@ Public Class mdiLoaderParent
 
 #Region " Options Menu Processing"
 
-    Private Sub SizeIconButtonsToolStripMenuItem(ByVal sz As Size, ByVal iconList As ImageList)
+    Private Sub SizeIconButtons(ByVal sz As Size, ByVal iconList As ImageList)
 
         ' The size is saved first because the LayoutCompleted handlers and the serial port menu
         ' read it back to choose an image list.
@@ -93,11 +93,11 @@ Public Class mdiLoaderParent
     End Sub
 
     Private Sub LargeIconButtonsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnLargeIconButtons.Click
-        Call SizeIconButtonsToolStripMenuItem(New Size(32, 32), Icon32x32ImageList)           'Set all images to 32x32
+        Call SizeIconButtons(New Size(32, 32), Icon32x32ImageList)           'Set all images to 32x32
     End Sub
 
     Private Sub SmallIconButtonsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnSmallIconButtons.Click
-        Call SizeIconButtonsToolStripMenuItem(New Size(16, 16), Icon16x16ImageList)             'Set all images to 16x16
+        Call SizeIconButtons(New Size(16, 16), Icon16x16ImageList)             'Set all images to 16x16
     End Sub
 
 #End Region
@@ -489,7 +489,7 @@ Public Class mdiLoaderParent
 
     ''' <summary>
     ''' Each layout of either strip reapplies the saved icon size. This also runs the size nudging
-    ''' in SizeIconButtonsToolStripMenuItem, which lays the strips out again.
+    ''' in SizeIconButtons, which lays the strips out again.
     ''' </summary>
     Private Sub EngineSystemToolStrip_LayoutCompleted(ByVal sender As Object, ByVal e As System.EventArgs) Handles EngineSystemToolStrip.LayoutCompleted
         Dim sz, sz16 As Size
@@ -499,9 +499,9 @@ Public Class mdiLoaderParent
         sz = My.Settings.IconScalingSize()
 
         If sz = sz16 Then                               'set the image list to clone
-            Call SizeIconButtonsToolStripMenuItem(sz, Icon16x16ImageList)                     ' then sixes list to the 32x32
+            Call SizeIconButtons(sz, Icon16x16ImageList)                     ' then sixes list to the 32x32
         Else
-            Call SizeIconButtonsToolStripMenuItem(sz, Icon32x32ImageList)
+            Call SizeIconButtons(sz, Icon32x32ImageList)
         End If
 
     End Sub
@@ -514,9 +514,9 @@ Public Class mdiLoaderParent
         sz = My.Settings.IconScalingSize()
 
         If sz = sz16 Then                               'set the image list to clone
-            Call SizeIconButtonsToolStripMenuItem(sz, Icon16x16ImageList)                     ' then sixes list to the 32x32
+            Call SizeIconButtons(sz, Icon16x16ImageList)                     ' then sixes list to the 32x32
         Else
-            Call SizeIconButtonsToolStripMenuItem(sz, Icon32x32ImageList)
+            Call SizeIconButtons(sz, Icon32x32ImageList)
         End If
     End Sub
 
