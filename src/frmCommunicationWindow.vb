@@ -1,7 +1,7 @@
 Public Class frmCommunicationWindow
     Private Const RETRY_COUNT As Integer = 3    'In Case of Command Retries.
     Private m_errorMsg As String = ""           'Private Message for error logging and messaging windows.
-    Private m_stateRetryCount As Integer = 3    'Number of retries of a given state. Allows for functions to try the same statement several times to test if they will
+    Private m_stateRetryCount As Integer = RETRY_COUNT    'Number of retries of a given state. Allows for functions to try the same statement several times to test if they will
     'work before failure is given.
     Private m_PresentState As STATE_MACHINE = STATE_MACHINE.OPEN_PORT_STATE   'Initial State of the state machine.
 

@@ -195,8 +195,8 @@ Public Class frmGettingEEDataFromRemote
                 lblFileName.Text = dlgSaveEEDataFile.FileName
                 lblStartTime.Text = "Started at: " & TimeOfDay.ToShortTimeString.ToString
                 ' The bars are set up only when starting from address 0.
-                If m_CurrentReadAddress = 0 Then
-                    m_CurrentReadAddress = 0
+                If m_CurrentReadAddress = START_ADDRESS Then
+                    m_CurrentReadAddress = START_ADDRESS
                     pbSendData.Minimum = 0
                     pbSendData.Maximum = END_ADDRESS
                     pbSendDataTotal.Minimum = 0
@@ -218,10 +218,10 @@ Public Class frmGettingEEDataFromRemote
                 bytes_to_read = m_TIURemoteEEDataSerialPortAccess.m_comPort.BytesToRead
                 ' A full packet is ADDRESS_SIZE + DATA_SIZE + CHECKSUM_SIZE = 4 + 32 + 1 = 37
                 ' bytes. The block is only read once that many bytes are waiting.
-                If bytes_to_read >= 37 Then
+                If bytes_to_read >= ADDRESS_SIZE + DATA_SIZE + CHECKSUM_SIZE Then
                     Try
                         Dim returnAddressedValue As Integer
-                        returnAddressedValue = m_TIURemoteEEDataSerialPortAccess.ReadDataBlock(m_CurrentReadAddress, 37)
+                        returnAddressedValue = m_TIURemoteEEDataSerialPortAccess.ReadDataBlock(m_CurrentReadAddress, ADDRESS_SIZE + DATA_SIZE + CHECKSUM_SIZE)
                         pbSendDataTotal.Value = m_CurrentReadAddress
                         ' The inner bar wraps because of the Mod. Address 4096 gives 65536 Mod
                         ' 65535 = 1, so the bar restarts about every 256 blocks.
@@ -259,7 +259,7 @@ Public Class frmGettingEEDataFromRemote
                         timeOut_Cycle_Max = 250
                         m_stateRetryCount = m_stateRetryCount - 1
                         If m_stateRetryCount <= 0 Then
-                            ErrorBox("Timeout waiting for packet length, Expected : " & (DATA_SIZE + 5).ToString & " Got : " & bytes_to_read.ToString)
+                            ErrorBox("Timeout waiting for packet length, Expected : " & (ADDRESS_SIZE + DATA_SIZE + CHECKSUM_SIZE).ToString & " Got : " & bytes_to_read.ToString)
                         End If
                     End If
 

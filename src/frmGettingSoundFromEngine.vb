@@ -99,7 +99,7 @@ Public Class frmGettingSoundFromEngine
         ' Static locals keep their values between ticks and between runs of this form instance.
         ' Every one except present_com_port is cleared in PREP_FOR_GET_PORTS_STATE. A retry
         ' therefore goes on scanning from the port after the last one tried.
-        Static read_address_count As Integer = 0
+        Static read_address_count As Integer = START_ADDRESS
         Static HO_EE_address_count As Integer = 0
         Static present_com_port As Integer = -1
         Static port_loop_count As Integer = 0
@@ -142,7 +142,7 @@ Public Class frmGettingSoundFromEngine
 
                 ' Clearing the per-run counters and the engine details here lets a retry after low
                 ' quality start fresh.
-                read_address_count = 0
+                read_address_count = START_ADDRESS
                 m_engineAddress = Nothing
                 lblEngineAddress.Text = "??"
                 lblEngineMemory.Text = "??"
@@ -547,8 +547,8 @@ Public Class frmGettingSoundFromEngine
                                     "   (" & Hex(read_address_count).Trim().PadLeft(5, "0"c) & ")"
                 ' The progress bars are set up only before the first block, while the count is
                 ' still 0.
-                If (read_address_count = 0) Then
-                    read_address_count = 0
+                If (read_address_count = START_ADDRESS) Then
+                    read_address_count = START_ADDRESS
                     pbSendDataTotal.Minimum = 0
                     ' The total bar uses the same end value, m_maxCharAddress \ 2, that decides
                     ' when reading stops.
@@ -581,7 +581,7 @@ Public Class frmGettingSoundFromEngine
                     If (read_address_count >= (m_EngineSerialPortAccess.m_maxCharAddress \ 2)) Then
                         ' The count is reset so the next run starts at address 0. That also makes
                         ' the progress bars set themselves up again at the top of READ_DATA_STATE.
-                        read_address_count = 0
+                        read_address_count = START_ADDRESS
                         m_PresentState = STATE_MACHINE.COMPLETE_STATE
                     ElseIf (read_address_count + READ_BLOCK_SIZE > (m_EngineSerialPortAccess.m_maxCharAddress \ 2)) Then
                         m_PresentState = STATE_MACHINE.FINAL_READ_DATA_STATE

@@ -90,7 +90,7 @@ Partial Public Class frmSendingMfgDataToEngine
 				m_PresentState = STATE_MACHINE.CANCEL_STATE
 			Else
 				m_errorMsg = ""
-				m_stateRetryCount = 3
+				m_stateRetryCount = RETRY_COUNT
 			End If
 		Else
 			' This box has only an OK button, so it always returns Ok and always moves to

@@ -167,7 +167,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     ' next tick repeats the step. The messages collect in m_errorMsg, and ErrorBox
                     ' gets them once m_stateRetryCount reaches 0. Success resets the count to 3
                     ' for the next step.
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.CHECK_FOR_ENGINES_STATE
                 Catch ex As Exception
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
@@ -183,7 +183,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 Try
                     m_EngineSerialPortAccess.SendAndResponseLine("Ux", " okay")       'Clear Consist
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.CHECK_FOR_ENGINES_STATE
                 Catch ex As Exception
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
@@ -208,7 +208,7 @@ Partial Public Class frmSendingMfgDataToEngine
                         m_PresentState = STATE_MACHINE.CANCEL_STATE
                     Else                                        'We have ONE engine to work with!
                         m_errorMsg = ""
-                        m_stateRetryCount = 3
+                        m_stateRetryCount = RETRY_COUNT
                         lblEngineState.Text = "Found"
                         ' The shown address is one less than the engine's address when that is
                         ' above 1, so 5 shows as 4 and 1 stays 1. A non-numeric address makes CInt
@@ -232,7 +232,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     ' The raw address is sent here, not the shown one.
                     m_EngineSerialPortAccess.SendAndResponseLine("y" & m_engineAddress, " okay")
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SET_SCS_MODE_STATE       'Engine Address has now been set, set Engine to SCS mode (no loco power)
                 Catch ex As Exception
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
@@ -248,7 +248,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 Try
                     m_EngineSerialPortAccess.SetSCSMode()
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SET_THROTTLE_STATE       'Set throttle
                 Catch ex As Exception
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
@@ -264,7 +264,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 Try
                     m_EngineSerialPortAccess.SendAndResponseLine("s0000", " okay")
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SET_VOLUME_STATE
                 Catch ex As Exception
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
@@ -280,7 +280,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 Try
                     m_EngineSerialPortAccess.SendAndResponseLine("v0000", " okay")
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SET_LIGHTS_STATE
                 Catch ex As Exception
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
@@ -296,7 +296,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 Try
                     m_EngineSerialPortAccess.SendAndResponseLine("aa0", " okay")
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SET_QUALITY_STATE
                 Catch ex As Exception
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
@@ -315,12 +315,12 @@ Partial Public Class frmSendingMfgDataToEngine
                     ' cancelling.
                     If (quality >= 95) Then     'Good enough connection to trust it!
                         m_errorMsg = ""
-                        m_stateRetryCount = 3
+                        m_stateRetryCount = RETRY_COUNT
                         m_PresentState = STATE_MACHINE.GET_ENGINE_TYPE_STATE
                     Else
                         MsgBox("Critical Error.  Unable to continue" & vbCrLf & vbCrLf & "Track Interface Quality level is too low. (" & quality.ToString & ")" & vbCrLf & "Try to improve the Engine on the track and retry.", MsgBoxStyle.Exclamation)
                         m_errorMsg = ""
-                        m_stateRetryCount = 3
+                        m_stateRetryCount = RETRY_COUNT
                         m_PresentState = STATE_MACHINE.PREP_FOR_GET_PORTS_STATE
                     End If
                 Catch ex As Exception
@@ -337,7 +337,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 Try
                     m_EngineSerialPortAccess.GetEngineType()
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     lblEngineType.Text = m_EngineSerialPortAccess.m_engineType
                     m_PresentState = STATE_MACHINE.LONG_ADDRESS_SUPPORT_STATE
                 Catch ex As Exception
@@ -354,7 +354,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 Try
                     m_EngineSerialPortAccess.TIULongAddressSupport()
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.ENGINE_MEMORY_SIZE_STATE
                 Catch ex As Exception
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
@@ -377,7 +377,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     m_EngineSerialPortAccess.m_maxCharAddress = IIf(m_EngineSerialPortAccess.m_engineMemorySize = "1 MB", Val("&H" & m_EngineSerialPortAccess.m_sectorArray1MB(1).Trim) * 2, Val("&H" & m_EngineSerialPortAccess.m_sectorArray2MB(1).Trim) * 2)
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.PREP_FOR_READ_DATA_STATE
                 Catch ex As Exception
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
@@ -393,7 +393,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 lblLoadTime.Text = "2 MINUTES."
 
                 m_errorMsg = ""
-                m_stateRetryCount = 3
+                m_stateRetryCount = RETRY_COUNT
                 ' The offset is shown in hex padded to 4 digits, so 4096 shows as "1000".
                 lblStatus.Text = "Getting the Existing Sector Data from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString & "   (" & (Hex(dataBlockRetryCount).Trim.PadLeft(4, "0"c)) & ")"
                 m_PresentState = STATE_MACHINE.READ_DATA_STATE
@@ -448,7 +448,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     End If
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                 Catch ex As Exception
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
                     m_stateRetryCount -= 1
@@ -478,7 +478,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     lblProgress.Text = CInt((dataBlockRetryCount - pbSendDataTotal.Minimum) / (pbSendDataTotal.Maximum - pbSendDataTotal.Minimum) * 100).ToString & "% Complete"
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.MERGE_NEW_MFG_DATA_STATE
                 Catch ex As Exception
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
@@ -494,7 +494,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 Try
                     MergeMfgData()    'Merge in the new mfg data     
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SET_FAST_PROGRAMMING_MODE_STATE
                 Catch ex As Exception
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
@@ -512,7 +512,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     ' sector.
                     m_EngineSerialPortAccess.SendAndResponseLine("Lf", " okay")       'Put Engine into Fast Programming Mode
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.PREP_FOR_ERASE_AND_WRITE_SECTOR_STATE
                 Catch ex As Exception
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
@@ -529,7 +529,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 lastSectorNumber = 0
                 sectorNumber = 0                'Start with Sector # 0, the first sector
                 m_errorMsg = ""
-                m_stateRetryCount = 3
+                m_stateRetryCount = RETRY_COUNT
                 ' Each sector starts with 3 rounds of retries;
                 ' COMPLETE_ERASE_AND_WRITE_SECTOR_STATE resets this for the next sector.
                 retryMaxCount = 3
@@ -547,7 +547,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     ' retry path comes back to this state.
                     m_EngineSerialPortAccess.EraseAndVerifySector(sectorNumber)
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.BEGIN_WRITE_SECTOR_STATE       'Sector erased, verified, prep for send it up
                 Catch ex As Exception
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
@@ -571,7 +571,7 @@ Partial Public Class frmSendingMfgDataToEngine
                         pbSendData.Minimum = sectorMinAddress
                         pbSendData.Maximum = sectorMaxAddress
                         m_errorMsg = ""
-                        m_stateRetryCount = 3
+                        m_stateRetryCount = RETRY_COUNT
                         m_PresentState = STATE_MACHINE.WRITE_SECTOR_DATA_STATE
 
                     ElseIf (writeResponse = "Skipped") Then      'Do not write this block
@@ -587,7 +587,7 @@ Partial Public Class frmSendingMfgDataToEngine
                         pbSendData.Value = sectorMinAddress
                         lblProgress.Text = Convert.ToString(CInt((sectorMinAddress - pbSendDataTotal.Minimum) / (pbSendDataTotal.Maximum - pbSendDataTotal.Minimum) * 100)) & "% Complete"
                         m_errorMsg = ""
-                        m_stateRetryCount = 3
+                        m_stateRetryCount = RETRY_COUNT
                         m_PresentState = STATE_MACHINE.COMPLETE_ERASE_AND_WRITE_SECTOR_STATE
                     End If
 
@@ -619,7 +619,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 ' Using >= means a last step that overshoots the end still finishes the sector.
                 If (sectorMinAddress >= sectorMaxAddress) Then  'We have sent the sector to the Engine, check the response
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.CHECK_WRITE_SECTOR_RESPONSE_STATE
                 End If
 
@@ -631,7 +631,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     m_EngineSerialPortAccess.CheckWriteSectorResponse()       'Check for an ok, we expect both an echo and ok at the end of a WRS command if the status is good
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.VERIFY_SECTOR_STATE
 
                     lblStatus.Text = "Verifing Sector " & sectorNumber.ToString & " of " & lastSectorNumber.ToString & " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
@@ -652,7 +652,7 @@ Partial Public Class frmSendingMfgDataToEngine
                             ErrorBox(m_errorMsg, True)
                         Else
                             m_errorMsg = ""
-                            m_stateRetryCount = 3
+                            m_stateRetryCount = RETRY_COUNT
                             If (retryMaxCount > 1) Then
                                 ' The slower interval stretches the gap between the blocks sent in
                                 ' WRITE_SECTOR_DATA_STATE, one block per tick. VERIFY_SECTOR_STATE
@@ -682,7 +682,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     Me.Cursor = Cursors.WaitCursor
                     m_EngineSerialPortAccess.VerifyWriteSector(sectorNumber, m_EngineSerialPortAccess.m_byteCharArray)
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.COMPLETE_ERASE_AND_WRITE_SECTOR_STATE
                 Catch ex As Exception
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
@@ -696,7 +696,7 @@ Partial Public Class frmSendingMfgDataToEngine
                             ErrorBox(m_errorMsg, True)
                         Else
                             m_errorMsg = ""
-                            m_stateRetryCount = 3
+                            m_stateRetryCount = RETRY_COUNT
                             m_PresentState = STATE_MACHINE.ERASE_SECTOR_STATE
                         End If
                     End If
@@ -725,7 +725,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     ' the write.
                     m_EngineSerialPortAccess.SendAndResponseLine("Lc", " okay")       'Put Engine into Normal Programming Mode
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SET_VOLUME_HIGH_STATE
                 Catch ex As Exception
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
@@ -743,7 +743,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     ' zeroed and scan turned off before the write.
                     m_EngineSerialPortAccess.SendAndResponseLine("v0070", " okay")
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SET_HORN_OFF_STATE
                 Catch ex As Exception
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
@@ -759,7 +759,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 Try
                     m_EngineSerialPortAccess.SendAndResponseLine("bFFD", " okay")
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SET_BELL_OFF_STATE
                 Catch ex As Exception
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
@@ -775,7 +775,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 Try
                     m_EngineSerialPortAccess.SendAndResponseLine("bFFB", " okay")
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
 
                     'Go to our next state
@@ -796,7 +796,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     ' This reverses the X0 sent in SCAN_DISABLE_STATE.
                     m_EngineSerialPortAccess.SendAndResponseLine("X1", " okay")
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.APPEND_TO_FILE_STATE       'Scan is back on
                 Catch ex As Exception
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message

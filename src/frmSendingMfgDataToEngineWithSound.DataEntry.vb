@@ -100,7 +100,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
             Else
                 m_errorMsg = ""
                 ' Retry clears the stored error and gives the current state three more attempts.
-                m_stateRetryCount = 3
+                m_stateRetryCount = RETRY_COUNT
             End If
         Else
             Dim iOK As Boolean

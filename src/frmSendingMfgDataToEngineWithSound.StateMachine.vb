@@ -283,7 +283,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     ' Reset the error message.
                     ' Setup the restry for the next state
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     m_PresentState = STATE_MACHINE.CHECK_FOR_ENGINES_STATE
                 Catch ex As Exception
@@ -307,7 +307,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     ' Reset the error message.
                     ' Setup the restry for the next state
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     m_PresentState = STATE_MACHINE.CHECK_FOR_ENGINES_STATE
                 Catch ex As Exception
@@ -349,7 +349,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     Else
 
                         m_errorMsg = ""
-                        m_stateRetryCount = 3
+                        m_stateRetryCount = RETRY_COUNT
                         lblEngineState.Text = "Found"
                         ' Addresses above 1 are shown one lower than the value kept in
                         ' m_engineAddress; 1 and below are shown unchanged. For example, a stored
@@ -384,7 +384,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     ' Reset the error message.
                     ' Setup the retry for the next state
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     m_PresentState = STATE_MACHINE.SET_SCS_MODE_STATE
                 Catch ex As Exception
@@ -409,7 +409,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     ' Reset the error message.
                     ' Setup the retry for the next state
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     m_PresentState = STATE_MACHINE.SET_THROTTLE_STATE
                 Catch ex As Exception
@@ -433,7 +433,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     ' Reset the error message.
                     ' Setup the retry for the next state
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     m_PresentState = STATE_MACHINE.SET_VOLUME_STATE
                 Catch ex As Exception
@@ -457,7 +457,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     ' Reset the error message.
                     ' Setup the retry for the next state
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     m_PresentState = STATE_MACHINE.SET_LIGHTS_STATE
                 Catch ex As Exception
@@ -481,7 +481,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     ' Reset the error message.
                     ' Setup the retry for the next state
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     m_PresentState = STATE_MACHINE.SET_QUALITY_STATE
                 Catch ex As Exception
@@ -513,7 +513,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                         ' Reset the error message.
                         ' Setup the retry for the next state
                         m_errorMsg = ""
-                        m_stateRetryCount = 3
+                        m_stateRetryCount = RETRY_COUNT
 
                         m_PresentState = STATE_MACHINE.GET_ENGINE_TYPE_STATE
                     Else
@@ -524,7 +524,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                         ' Reset the error message.
                         ' Setup the retry for the next state
                         m_errorMsg = ""
-                        m_stateRetryCount = 3
+                        m_stateRetryCount = RETRY_COUNT
 
                         ' Look for the other TIUs
                         m_PresentState = STATE_MACHINE.PREP_FOR_GET_PORTS_STATE
@@ -552,7 +552,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     ' Reset the error message.
                     ' Setup the retry for the next state
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     lblEngineType.Text = m_EngineSerialPortAccess.m_engineType
 
@@ -614,7 +614,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     ' Reset the error message.
                     ' Setup the retry for the next state
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
 
                     ' A "2 MB" file needs the TIU to support long addresses, or the run ends. Any
@@ -655,7 +655,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     ' Reset the error message.
                     ' Setup the retry for the next state
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     lblEngineMemory.Text = m_EngineSerialPortAccess.m_engineMemorySize
 
@@ -707,7 +707,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     ' Reset the error message.
                     ' Setup the retry for the next state
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     ' The loader data step runs only in the dealer version, between the
                     ' manufacturing data and odometer transfers.
@@ -742,7 +742,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     ' Reset the error message.
                     ' Setup the retry for the next state
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
 
                     m_PresentState = STATE_MACHINE.TRANSFER_ODOMETER_DATA_STATE
@@ -775,7 +775,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     ' Reset the error message.
                     ' Setup the retry for the next state
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     m_PresentState = STATE_MACHINE.TRANSFER_CHRONOMETER_DATA_STATE
 
@@ -805,7 +805,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     ' Reset the error message.
                     ' Setup the retry for the next state
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
 
                     m_PresentState = If(m_sendMfgData, STATE_MACHINE.MERGE_NEW_MFG_DATA_STATE, STATE_MACHINE.CALCULATE_CHECKSUM_STATE)
@@ -840,7 +840,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     ' Reset the error message.
                     ' Setup the retry for the next state
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     m_PresentState = STATE_MACHINE.CALCULATE_CHECKSUM_STATE
                 Catch ex As Exception
@@ -867,7 +867,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     ' Reset the error message.
                     ' Setup the retry for the next state
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     m_PresentState = STATE_MACHINE.SET_FAST_PROGRAMMING_MODE_STATE
                 Catch ex As Exception
@@ -896,7 +896,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     ' Reset the error message.
                     ' Setup the retry for the next state
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     m_PresentState = STATE_MACHINE.PREP_FOR_ERASE_AND_WRITE_SECTOR_STATE
                 Catch ex As Exception
@@ -946,7 +946,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                 lblStartTime.Text = "Started at: " & TimeOfDay.ToShortTimeString.ToString
 
                 m_errorMsg = ""
-                m_stateRetryCount = 3
+                m_stateRetryCount = RETRY_COUNT
                 ' loadTimer is the number of erase-and-write attempts a sector gets when its reply
                 ' check or verify keeps failing.
                 loadTimer = 3
@@ -965,7 +965,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     m_EngineSerialPortAccess.EraseAndVerifySector(sectorIndex)
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     'Go to the next state
                     m_PresentState = STATE_MACHINE.BEGIN_WRITE_SECTOR_STATE
@@ -1009,7 +1009,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                         pbSendData.Maximum = bytesWritten
 
                         m_errorMsg = ""
-                        m_stateRetryCount = 3
+                        m_stateRetryCount = RETRY_COUNT
 
                         m_PresentState = STATE_MACHINE.WRITE_SECTOR_DATA_STATE
                     ElseIf statusReturn = "Skipped" Then
@@ -1030,7 +1030,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                         lblProgress.Text = Convert.ToString(CInt(((sectorCharIndex - pbSendDataTotal.Minimum) / (pbSendDataTotal.Maximum - pbSendDataTotal.Minimum)) * 100)) & "% Complete"
 
                         m_errorMsg = ""
-                        m_stateRetryCount = 3
+                        m_stateRetryCount = RETRY_COUNT
 
                         m_PresentState = STATE_MACHINE.COMPLETE_ERASE_AND_WRITE_SECTOR_STATE
                     End If
@@ -1074,7 +1074,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                 ' number of blocks, so the test is >= rather than =.
                 If sectorCharIndex >= bytesWritten Then
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.CHECK_WRITE_SECTOR_RESPONSE_STATE
                 End If
 
@@ -1088,7 +1088,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     m_EngineSerialPortAccess.CheckWriteSectorResponse()
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.VERIFY_SECTOR_STATE
 
 
@@ -1114,7 +1114,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                             ErrorBox(m_errorMsg, True)
                         Else
                             m_errorMsg = ""
-                            m_stateRetryCount = 3
+                            m_stateRetryCount = RETRY_COUNT
 
                             'Slow down on the programming
                             If loadTimer > 1 Then
@@ -1148,7 +1148,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     m_EngineSerialPortAccess.VerifyWriteSector(sectorIndex, m_MELMEZASoundFileAccess.m_dataCharSet)
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     'Go to the next state
                     m_PresentState = STATE_MACHINE.COMPLETE_ERASE_AND_WRITE_SECTOR_STATE
@@ -1168,7 +1168,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                             ErrorBox(m_errorMsg, True)
                         Else
                             m_errorMsg = ""
-                            m_stateRetryCount = 3
+                            m_stateRetryCount = RETRY_COUNT
                             m_PresentState = STATE_MACHINE.ERASE_SECTOR_STATE
                         End If
                     End If
@@ -1237,11 +1237,11 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                         paramBlockIndex = 0
                         ' Setup the restry for the next state
                         m_errorMsg = ""
-                        m_stateRetryCount = 3
+                        m_stateRetryCount = RETRY_COUNT
                         m_PresentState = STATE_MACHINE.SET_NORMAL_PROGRAMMING_MODE_STATE
                     Else
                         m_errorMsg = ""
-                        m_stateRetryCount = 3
+                        m_stateRetryCount = RETRY_COUNT
                     End If
 
                 Catch ex As Exception
@@ -1270,7 +1270,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     ' Reset the error message.
                     ' Setup the restry for the next state
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     m_PresentState = STATE_MACHINE.ERASE_PARAMETER_SECTORS_STATE
                 Catch ex As Exception
@@ -1304,7 +1304,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     End If
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.FACTORY_RESET_STATE
                 Catch ex As Exception
 
@@ -1343,7 +1343,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     ' Reset the error message.
                     ' Setup the restry for the next state
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SET_WORKING_ADDRESS_AGAIN_STATE
                 Catch ex As Exception
 
@@ -1371,7 +1371,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     ' Reset the error message.
                     ' Setup the restry for the next state
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     m_PresentState = STATE_MACHINE.SET_SCS_MODE_AGAIN_STATE
                 Catch ex As Exception
@@ -1395,7 +1395,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     ' Reset the error message.
                     ' Setup the restry for the next state
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     m_PresentState = STATE_MACHINE.SET_VOLUME_LOW_STATE
                 Catch ex As Exception
@@ -1421,7 +1421,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     ' Reset the error message.
                     ' Setup the restry for the next state
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     m_PresentState = STATE_MACHINE.SET_VOLUME_HIGH_STATE
                 Catch ex As Exception
@@ -1445,7 +1445,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     ' Reset the error message.
                     ' Setup the restry for the next state
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     m_PresentState = STATE_MACHINE.SET_DIRECTION_FWD_STATE
                 Catch ex As Exception
@@ -1470,7 +1470,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     m_EngineSerialPortAccess.SendAndResponseLine("d0", " okay")
                     ' Setup the restry for the next state
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     m_PresentState = STATE_MACHINE.SET_DIRECTION_REV_STATE
                 Catch ex As Exception
@@ -1495,7 +1495,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     ' Reset the error message.
                     ' Setup the restry for the next state
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     m_PresentState = STATE_MACHINE.SET_DIRECTION_FWD_AGAIN_STATE
                 Catch ex As Exception
@@ -1519,7 +1519,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     ' Reset the error message.
                     ' Setup the restry for the next state
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     m_PresentState = STATE_MACHINE.SET_HORN_OFF_STATE
                 Catch ex As Exception
@@ -1544,7 +1544,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     ' Reset the error message.
                     ' Setup the restry for the next state
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     m_PresentState = STATE_MACHINE.SET_BELL_OFF_STATE
 
@@ -1569,7 +1569,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     ' Reset the error message.
                     ' Setup the restry for the next state
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     m_PresentState = STATE_MACHINE.SET_TIU_SCAN_ENABLE_STATE
                 Catch ex As Exception
@@ -1594,7 +1594,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     ' Reset the error message.
                     ' Setup the restry for the next state
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     m_PresentState = If(m_sendMfgData, STATE_MACHINE.APPEND_TO_FILE_STATE, STATE_MACHINE.COMPLETE_STATE)
                 Catch ex As Exception
