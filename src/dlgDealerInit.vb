@@ -23,7 +23,7 @@ Public Class dlgDealerInit
                 ' Only a single match is copied directly; no folder, none or several fall through
                 ' to asking the user.
                 If fileList IsNot Nothing AndAlso fileList.Count = 1 Then
-                    My.Computer.FileSystem.CopyFile(fileList(0).ToString, m_newFileName)
+                    My.Computer.FileSystem.CopyFile(fileList(0), m_newFileName)
                 Else
                     dlgCopyFile.FileName = m_newDealerNumber + ".txt"
                     dlgCopyFile.Filter = "Dealer Log file, " & m_newDealerNumber & ".txt|" & m_newDealerNumber & ".txt"
@@ -53,7 +53,7 @@ Public Class dlgDealerInit
     Private Sub dlgDealerInit_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         'Set the heading
-        lblTitle.Text = "Inital Dealer Log file setup for " + m_newDealerNumber.ToString + "."
+        lblTitle.Text = "Inital Dealer Log file setup for " + m_newDealerNumber + "."
 
     End Sub
 End Class

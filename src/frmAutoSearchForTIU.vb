@@ -117,7 +117,7 @@ Public Class frmAutoSearchForTIU
                 End Try
             Case STATE_MACHINE.SEARCH_FOR_TIU_STATE
                 ' The trail grows by one dot per tick. With WindowCount at 4 it reads " ...".
-                lblStatus.Text = "Searching for TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString & " ".PadRight(WindowCount, "."c)
+                lblStatus.Text = "Searching for TIU on " & m_EngineSerialPortAccess.m_comPort.PortName & " ".PadRight(WindowCount, "."c)
                 WindowCount += 1
                 ' The timer interval is 250 ms, so this warning comes after about 51 polls
                 ' (roughly 13 s plus reply time). The count then restarts.
@@ -141,7 +141,7 @@ Public Class frmAutoSearchForTIU
                     m_PresentState = STATE_MACHINE.GET_PORTS_STATE
                 End Try
             Case STATE_MACHINE.GET_PASSWORD_STATE
-                lblStatus.Text = "Unlocking the TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Unlocking the TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 Update()
                 Try
@@ -152,12 +152,12 @@ Public Class frmAutoSearchForTIU
                 End Try
 
             Case STATE_MACHINE.COMPLETE_STATE
-                lblStatus.Text = "TIU Found on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "TIU Found on " & m_EngineSerialPortAccess.m_comPort.PortName
                 Update()
                 System.Media.SystemSounds.Exclamation.Play()
                 MsgBox("Auto Search for TIU is Complete!" & vbCrLf & _
                         lblStatus.Text, vbInformation)
-                My.Settings.ComPort = m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                My.Settings.ComPort = m_EngineSerialPortAccess.m_comPort.PortName
                 ' Moving to CANCEL_STATE makes the next tick close the form without asking for
                 ' confirmation.
                 m_PresentState = STATE_MACHINE.CANCEL_STATE

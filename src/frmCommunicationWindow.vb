@@ -61,7 +61,7 @@ Public Class frmCommunicationWindow
                 ' The rate is set here whatever the designer holds. N, 8, 1 in the status text are
                 ' the SerialPort defaults, not set here.
                 SerialPortAccess.BaudRate = 57600
-                lblStatus.Text = "Trying to open the Serial Port " + SerialPortAccess.PortName.ToString + " at " + SerialPortAccess.BaudRate.ToString + ", N, 8, 1"
+                lblStatus.Text = "Trying to open the Serial Port " + SerialPortAccess.PortName + " at " + SerialPortAccess.BaudRate.ToString + ", N, 8, 1"
                 Try
                     ' Open throws if the port is already open.
                     If SerialPortAccess.IsOpen Then SerialPortAccess.Close() 'Ensure that its closed before trying to open.
@@ -73,7 +73,7 @@ Public Class frmCommunicationWindow
                     ErrorBox("Unable to open the specified serial port." + vbCrLf + ex.Message, True) 'Allow a Retry Operation.
                 End Try
             Case STATE_MACHINE.SEARCH_FOR_RECEIVE
-                lblStatus.Text = "Connected to Serial Port " + SerialPortAccess.PortName.ToString + " at " + SerialPortAccess.BaudRate.ToString + ", N, 8, 1"
+                lblStatus.Text = "Connected to Serial Port " + SerialPortAccess.PortName + " at " + SerialPortAccess.BaudRate.ToString + ", N, 8, 1"
                 Me.Update()
                 Try
                     ' ReadExisting returns only what is buffered, often an empty string, and is

@@ -146,7 +146,7 @@ Public Class frmGettingEEDataFromRemote
                 End Try
 
             Case STATE_MACHINE.SEARCH_FOR_TIU_STATE
-                lblStatus.Text = "Searching for TIU on " & m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName.ToString & " ".PadRight(dotCount, "."c)
+                lblStatus.Text = "Searching for TIU on " & m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName & " ".PadRight(dotCount, "."c)
                 dotCount = dotCount + 1
                 ' After 50 failed attempts the user is warned, and the dot count starts again.
                 If dotCount > 50 Then
@@ -167,7 +167,7 @@ Public Class frmGettingEEDataFromRemote
                 End Try
 
             Case STATE_MACHINE.CHECK_FOR_UPLOAD_STATE
-                lblStatus.Text = "Waiting for upload command from Remote using TIU on " & m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Waiting for upload command from Remote using TIU on " & m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -193,7 +193,7 @@ Public Class frmGettingEEDataFromRemote
                 pnlStatus.Visible = False
                 pnlProgramming.Visible = True
                 lblFileName.Text = dlgSaveEEDataFile.FileName
-                lblStartTime.Text = "Started at: " & TimeOfDay.ToShortTimeString.ToString
+                lblStartTime.Text = "Started at: " & TimeOfDay.ToShortTimeString
                 ' The bars are set up only when starting from address 0.
                 If m_CurrentReadAddress = START_ADDRESS Then
                     m_CurrentReadAddress = START_ADDRESS
@@ -201,7 +201,7 @@ Public Class frmGettingEEDataFromRemote
                     pbSendData.Maximum = END_ADDRESS
                     pbSendDataTotal.Minimum = 0
                     pbSendDataTotal.Maximum = END_ADDRESS
-                    lblStatus.Text = "Getting the EE Data from the Remote using TIU on " & m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName.ToString & "  (" & Hex(m_CurrentReadAddress).Trim.PadLeft(4, "0"c) & ")"
+                    lblStatus.Text = "Getting the EE Data from the Remote using TIU on " & m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName & "  (" & Hex(m_CurrentReadAddress).Trim.PadLeft(4, "0"c) & ")"
                 End If
                 ' With the 10 ms interval, 250 ticks without a full packet is roughly 2.5 seconds.
                 ' That costs one retry out of RETRY_COUNT.
@@ -212,7 +212,7 @@ Public Class frmGettingEEDataFromRemote
                 m_PresentState = STATE_MACHINE.READ_DATA_STATE
 
             Case STATE_MACHINE.READ_DATA_STATE
-                lblStatus.Text = "Getting the EE Data from the Remote using TIU on " & m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName.ToString & "  (" & Hex(m_CurrentReadAddress).Trim.PadLeft(4, "0"c) & ")"
+                lblStatus.Text = "Getting the EE Data from the Remote using TIU on " & m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName & "  (" & Hex(m_CurrentReadAddress).Trim.PadLeft(4, "0"c) & ")"
                 Me.Update()
                 Dim bytes_to_read As Integer
                 bytes_to_read = m_TIURemoteEEDataSerialPortAccess.m_comPort.BytesToRead
@@ -283,7 +283,7 @@ Public Class frmGettingEEDataFromRemote
                 End Try
 
             Case STATE_MACHINE.COMPLETE_STATE
-                lblStatus.Text = "Completed Getting EE Data from Remote using TIU on " & m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Completed Getting EE Data from Remote using TIU on " & m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Media.SystemSounds.Exclamation.Play()

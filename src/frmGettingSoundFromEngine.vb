@@ -206,7 +206,7 @@ Public Class frmGettingSoundFromEngine
                 ' PadRight fills " " out to the loop count with dots. Example: a count of 3 gives
                 ' " ..", and 0 or 1 gives " ".
                 lblStatus.Text = "Searching for TIU on " & _
-                                  m_EngineSerialPortAccess.m_comPort.PortName.ToString() & _
+                                  m_EngineSerialPortAccess.m_comPort.PortName & _
                                   " ".PadRight(port_loop_count, "."c)
                 port_loop_count = port_loop_count + 1
 
@@ -235,7 +235,7 @@ Public Class frmGettingSoundFromEngine
                     m_PresentState = STATE_MACHINE.GET_PORTS_STATE
                 End Try
             Case STATE_MACHINE.GET_PASSWORD_STATE
-                lblStatus.Text = "Unlocking the TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString()
+                lblStatus.Text = "Unlocking the TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -250,13 +250,13 @@ Public Class frmGettingSoundFromEngine
                 pnlInstructions.Visible = False
                 pnlStatus.Visible = True
                 lblTIUFound.Text = "TIU FOUND ON " & _
-                                    m_EngineSerialPortAccess.m_comPort.PortName.ToString()
+                                    m_EngineSerialPortAccess.m_comPort.PortName
 
                 ' Save the the TIU com port 
-                My.Settings.ComPort = m_EngineSerialPortAccess.m_comPort.PortName.ToString()
+                My.Settings.ComPort = m_EngineSerialPortAccess.m_comPort.PortName
 
                 lblStatus.Text = "Disabling Scan using TIU on " & _
-                                  m_EngineSerialPortAccess.m_comPort.PortName.ToString()
+                                  m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -276,7 +276,7 @@ Public Class frmGettingSoundFromEngine
                 End Try
             Case STATE_MACHINE.CLEAR_CONSIST_STATE
                 lblStatus.Text = "Clear Consist for TIU on " & _
-                                  m_EngineSerialPortAccess.m_comPort.PortName.ToString()
+                                  m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -293,7 +293,7 @@ Public Class frmGettingSoundFromEngine
                 End Try
             Case STATE_MACHINE.CHECK_FOR_ENGINES_STATE
                 lblStatus.Text = "Checking for Engine using TIU on " & _
-                                  m_EngineSerialPortAccess.m_comPort.PortName.ToString()
+                                  m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -343,7 +343,7 @@ Public Class frmGettingSoundFromEngine
                 End Try
             Case STATE_MACHINE.SET_WORKING_ADDRESS_STATE
                 lblStatus.Text = "Setting working engine address " & m_engineAddressDisplay & " using TIU on " & _
-                                  m_EngineSerialPortAccess.m_comPort.PortName.ToString()
+                                  m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -360,7 +360,7 @@ Public Class frmGettingSoundFromEngine
                 End Try
             Case STATE_MACHINE.SET_SCS_MODE_STATE
                 lblStatus.Text = "Setting SCS mode of TIU on " & _
-                                  m_EngineSerialPortAccess.m_comPort.PortName.ToString()
+                                  m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -377,7 +377,7 @@ Public Class frmGettingSoundFromEngine
                 End Try
             Case STATE_MACHINE.SET_THROTTLE_STATE
                 lblStatus.Text = "Setting throttle off using TIU on " & _
-                                  m_EngineSerialPortAccess.m_comPort.PortName.ToString()
+                                  m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -394,7 +394,7 @@ Public Class frmGettingSoundFromEngine
                 End Try
             Case STATE_MACHINE.SET_VOLUME_STATE
                 lblStatus.Text = "Setting volume off using TIU on " & _
-                                  m_EngineSerialPortAccess.m_comPort.PortName.ToString()
+                                  m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -411,7 +411,7 @@ Public Class frmGettingSoundFromEngine
                 End Try
             Case STATE_MACHINE.SET_LIGHTS_STATE
                 lblStatus.Text = "Setting lights off using TIU on " & _
-                                  m_EngineSerialPortAccess.m_comPort.PortName.ToString()
+                                  m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -428,7 +428,7 @@ Public Class frmGettingSoundFromEngine
                 End Try
             Case STATE_MACHINE.SET_QUALITY_STATE
                 lblStatus.Text = "Checking quality of connection using TIU on " & _
-                                  m_EngineSerialPortAccess.m_comPort.PortName.ToString()
+                                  m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -457,7 +457,7 @@ Public Class frmGettingSoundFromEngine
                 End Try
             Case STATE_MACHINE.GET_ENGINE_TYPE_STATE
                 lblStatus.Text = "Getting engine type of TIU on " & _
-                                  m_EngineSerialPortAccess.m_comPort.PortName.ToString()
+                                  m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -475,7 +475,7 @@ Public Class frmGettingSoundFromEngine
                 End Try
             Case STATE_MACHINE.LONG_ADDRESS_SUPPORT_STATE
                 lblStatus.Text = "Determine long address support with TIU on " & _
-                                  m_EngineSerialPortAccess.m_comPort.PortName.ToString()
+                                  m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -492,7 +492,7 @@ Public Class frmGettingSoundFromEngine
                 End Try
             Case STATE_MACHINE.ENGINE_MEMORY_SIZE_STATE
                 lblStatus.Text = "Determine Engine memory size with TIU on " & _
-                                  m_EngineSerialPortAccess.m_comPort.PortName.ToString()
+                                  m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -530,7 +530,7 @@ Public Class frmGettingSoundFromEngine
 
                 m_errorMsg = ""
                 ' The start time is taken once, just before the first block is read.
-                lblStartTime.Text = "Started at: " & TimeOfDay.ToShortTimeString().ToString()
+                lblStartTime.Text = "Started at: " & TimeOfDay.ToShortTimeString()
                 m_stateRetryCount = RETRY_COUNT
 
                 lblFileName.Text = dlgSaveSoundFile.FileName
@@ -543,7 +543,7 @@ Public Class frmGettingSoundFromEngine
                 ' this form sets the interval back to 250.
                 tmrStateMachine.Interval = 1
                 lblStatus.Text = "Getting the Sound File from the Engine using TIU on " & _
-                                    m_EngineSerialPortAccess.m_comPort.PortName.ToString() & _
+                                    m_EngineSerialPortAccess.m_comPort.PortName & _
                                     "   (" & Hex(read_address_count).Trim().PadLeft(5, "0"c) & ")"
                 ' The progress bars are set up only before the first block, while the count is
                 ' still 0.
@@ -640,7 +640,7 @@ Public Class frmGettingSoundFromEngine
                 tmrStateMachine.Interval = 1
                 lblStatus.Text = "Getting HO Engine EE data " & _
                                  "using TIU on " & _
-                                 m_EngineSerialPortAccess.m_comPort.PortName.ToString() & _
+                                 m_EngineSerialPortAccess.m_comPort.PortName & _
                                  "   (" & Hex(HO_EE_address_count).Trim().PadLeft(2, "0"c) & ")"
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()

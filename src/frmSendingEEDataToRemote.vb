@@ -123,7 +123,7 @@ Public Class frmSendingEEDataToRemote
                 End Try
 
             Case STATE_MACHINE.SEARCH_FOR_TIU_STATE
-                lblStatus.Text = "Searching for TIU on " & m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName.ToString & " ".PadRight(dotCount, "."c)
+                lblStatus.Text = "Searching for TIU on " & m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName & " ".PadRight(dotCount, "."c)
                 dotCount = dotCount + 1
                 If dotCount > 50 Then
                     MsgBox("WARNING: The program is having a hard time finding a TIU connected." & vbCrLf & "Confirm that all the connections are correct and cycle power on the TIU.", vbExclamation)
@@ -141,7 +141,7 @@ Public Class frmSendingEEDataToRemote
                 End Try
 
             Case STATE_MACHINE.CHECK_FOR_DOWNLOAD_STATE
-                lblStatus.Text = "Waiting for download command from Remote using TIU on " & m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Waiting for download command from Remote using TIU on " & m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -163,7 +163,7 @@ Public Class frmSendingEEDataToRemote
                 pnlStatus.Visible = False
                 pnlProgramming.Visible = True
                 lblFileName.Text = dlgOpenEEDataFile.FileName
-                lblStartTime.Text = "Started at: " & TimeOfDay.ToShortTimeString.ToString
+                lblStartTime.Text = "Started at: " & TimeOfDay.ToShortTimeString
                 m_CurrentSendAddress = START_ADDRESS
                 pbSendData.Minimum = 0
                 pbSendData.Maximum = END_ADDRESS
@@ -175,7 +175,7 @@ Public Class frmSendingEEDataToRemote
                 m_PresentState = STATE_MACHINE.SEND_DATA_STATE
 
             Case STATE_MACHINE.SEND_DATA_STATE
-                lblStatus.Text = "Sending the file to the Remote using TIU on " & m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName.ToString & "  (" & Hex(m_CurrentSendAddress).PadLeft(4, "0"c) & ")"
+                lblStatus.Text = "Sending the file to the Remote using TIU on " & m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName & "  (" & Hex(m_CurrentSendAddress).PadLeft(4, "0"c) & ")"
                 Me.Update()
                 Try
                     m_TIURemoteEEDataSerialPortAccess.SendDataBlock(m_CurrentSendAddress)
@@ -201,7 +201,7 @@ Public Class frmSendingEEDataToRemote
                 pbSendDataTotal.Value = pbSendDataTotal.Maximum
                 pbSendData.Value = pbSendData.Maximum
                 lblProgress.Text = "100% Complete"
-                lblStatus.Text = "Completed " & lblTitle.Text & " using TIU on " & m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Completed " & lblTitle.Text & " using TIU on " & m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Media.SystemSounds.Exclamation.Play()

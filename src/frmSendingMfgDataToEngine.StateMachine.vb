@@ -113,7 +113,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 ' PadRight grows the single space into a row of dots, one more per attempt. At a
                 ' count of 5 that is the space plus 4 dots; counts of 0 and 1 leave just the
                 ' space.
-                lblStatus.Text = "Searching for TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString & " ".PadRight(portRetryCount, "."c)
+                lblStatus.Text = "Searching for TIU on " & m_EngineSerialPortAccess.m_comPort.PortName & " ".PadRight(portRetryCount, "."c)
                 portRetryCount += 1
                 ' After 50 attempts the user is warned and the count restarts, and the search goes
                 ' on.
@@ -138,7 +138,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 End Try
 
             Case STATE_MACHINE.GET_PASSWORD_STATE
-                lblStatus.Text = "Unlocking the TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Unlocking the TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -152,11 +152,11 @@ Partial Public Class frmSendingMfgDataToEngine
             Case STATE_MACHINE.SCAN_DISABLE_STATE
                 pnlInstructions.Visible = False
                 pnlStatus.Visible = True
-                lblTIUFound.Text = "TIU FOUND ON " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblTIUFound.Text = "TIU FOUND ON " & m_EngineSerialPortAccess.m_comPort.PortName
                 ' Once the port is saved here, later searches go to it directly instead of
                 ' scanning.
-                My.Settings.ComPort = m_EngineSerialPortAccess.m_comPort.PortName.ToString       'Save for next attempt
-                lblStatus.Text = "Disabling Scan using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                My.Settings.ComPort = m_EngineSerialPortAccess.m_comPort.PortName       'Save for next attempt
+                lblStatus.Text = "Disabling Scan using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -176,7 +176,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 End Try
 
             Case STATE_MACHINE.CLEAR_CONSIST_STATE
-                lblStatus.Text = "Clear Consist for TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Clear Consist for TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -192,7 +192,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 End Try
 
             Case STATE_MACHINE.CHECK_FOR_ENGINES_STATE
-                lblStatus.Text = "Checking for Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Checking for Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -224,7 +224,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 End Try
 
             Case STATE_MACHINE.SET_WORKING_ADDRESS_STATE
-                lblStatus.Text = "Setting working engine address " & m_engineAddressDisplay & " using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting working engine address " & m_engineAddressDisplay & " using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -241,7 +241,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 End Try
 
             Case STATE_MACHINE.SET_SCS_MODE_STATE
-                lblStatus.Text = "Setting SCS mode of TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting SCS mode of TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -257,7 +257,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 End Try
 
             Case STATE_MACHINE.SET_THROTTLE_STATE
-                lblStatus.Text = "Setting throttle off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting throttle off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -273,7 +273,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 End Try
 
             Case STATE_MACHINE.SET_VOLUME_STATE
-                lblStatus.Text = "Setting volume off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting volume off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -289,7 +289,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 End Try
 
             Case STATE_MACHINE.SET_LIGHTS_STATE
-                lblStatus.Text = "Setting lights off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting lights off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -305,7 +305,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 End Try
 
             Case STATE_MACHINE.SET_QUALITY_STATE
-                lblStatus.Text = "Checking quality of connection using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Checking quality of connection using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -330,7 +330,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 End Try
 
             Case STATE_MACHINE.GET_ENGINE_TYPE_STATE
-                lblStatus.Text = "Getting engine type of TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Getting engine type of TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -347,7 +347,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 End Try
 
             Case STATE_MACHINE.LONG_ADDRESS_SUPPORT_STATE
-                lblStatus.Text = "Determine long address support with TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Determine long address support with TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -363,7 +363,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 End Try
 
             Case STATE_MACHINE.ENGINE_MEMORY_SIZE_STATE
-                lblStatus.Text = "Determine Engine memory size with TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Determine Engine memory size with TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -395,13 +395,13 @@ Partial Public Class frmSendingMfgDataToEngine
                 m_errorMsg = ""
                 m_stateRetryCount = RETRY_COUNT
                 ' The offset is shown in hex padded to 4 digits, so 4096 shows as "1000".
-                lblStatus.Text = "Getting the Existing Sector Data from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString & "   (" & (Hex(dataBlockRetryCount).Trim.PadLeft(4, "0"c)) & ")"
+                lblStatus.Text = "Getting the Existing Sector Data from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName & "   (" & (Hex(dataBlockRetryCount).Trim.PadLeft(4, "0"c)) & ")"
                 m_PresentState = STATE_MACHINE.READ_DATA_STATE
 
             Case STATE_MACHINE.READ_DATA_STATE      'Read data to memory start
                 'Short Reads
                 tmrStateMachine.Interval = 1
-                lblStatus.Text = "Getting the Existing Sector Data from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString & "   (" & (Hex(dataBlockRetryCount).Trim.PadLeft(4, "0"c)) & ")"
+                lblStatus.Text = "Getting the Existing Sector Data from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName & "   (" & (Hex(dataBlockRetryCount).Trim.PadLeft(4, "0"c)) & ")"
 
                 ' Zero means the first block of this read, so the bars are set up only then. The
                 ' total bar counts characters and the section bar counts words, half as many.
@@ -459,7 +459,7 @@ Partial Public Class frmSendingMfgDataToEngine
 
                 'Final Read to finish data
                 tmrStateMachine.Interval = 1
-                lblStatus.Text = "Getting the Existing Sector Data from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString & "   (" & (Hex(dataBlockRetryCount).Trim.PadLeft(4, "0"c)) & ")"
+                lblStatus.Text = "Getting the Existing Sector Data from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName & "   (" & (Hex(dataBlockRetryCount).Trim.PadLeft(4, "0"c)) & ")"
 
                 ' The final read covers every remaining word including the end address itself,
                 ' hence the +1. With m_maxCharAddress \ 2 = 32768 and an offset of 32700,
@@ -503,7 +503,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 End Try
 
             Case STATE_MACHINE.SET_FAST_PROGRAMMING_MODE_STATE
-                lblStatus.Text = "Change to fast programming mode for Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Change to fast programming mode for Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -522,7 +522,7 @@ Partial Public Class frmSendingMfgDataToEngine
 
             Case STATE_MACHINE.PREP_FOR_ERASE_AND_WRITE_SECTOR_STATE
                 tmrStateMachine.Interval = 1
-                lblStatus.Text = "Sending the SN Data to the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Sending the SN Data to the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 ' lastSectorNumber is 0, so only sector 0 is erased, written and verified; the
                 ' check at COMPLETE_ERASE_AND_WRITE_SECTOR_STATE ends the loop after that one
                 ' sector.
@@ -537,7 +537,7 @@ Partial Public Class frmSendingMfgDataToEngine
 
             Case STATE_MACHINE.ERASE_SECTOR_STATE  'Erase and verify if needed sector (First Pass)
                 'Erase Sector
-                lblStatus.Text = "Erasing Sector " & sectorNumber.ToString & " of " & lastSectorNumber.ToString & " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Erasing Sector " & sectorNumber.ToString & " of " & lastSectorNumber.ToString & " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -557,7 +557,7 @@ Partial Public Class frmSendingMfgDataToEngine
 
             Case STATE_MACHINE.BEGIN_WRITE_SECTOR_STATE  'Write sector start
                 'Write Sector
-                lblStatus.Text = "Writing Sector " & sectorNumber.ToString & " of " & lastSectorNumber.ToString & " to Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString & "   (" & (Hex((sectorMinAddress / 2)).Trim.PadLeft(4, "0"c)) & ")"
+                lblStatus.Text = "Writing Sector " & sectorNumber.ToString & " of " & lastSectorNumber.ToString & " to Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName & "   (" & (Hex((sectorMinAddress / 2)).Trim.PadLeft(4, "0"c)) & ")"
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -599,7 +599,7 @@ Partial Public Class frmSendingMfgDataToEngine
 
             Case STATE_MACHINE.WRITE_SECTOR_DATA_STATE  'Write sector data
                 'Write Sector
-                lblStatus.Text = "Writing Sector " & sectorNumber.ToString & " of " & lastSectorNumber.ToString & " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString & "   (" & (Hex((sectorMinAddress / 2)).Trim.PadLeft(4, "0"c)) & ")"
+                lblStatus.Text = "Writing Sector " & sectorNumber.ToString & " of " & lastSectorNumber.ToString & " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName & "   (" & (Hex((sectorMinAddress / 2)).Trim.PadLeft(4, "0"c)) & ")"
 
                 Try
                     ' Blocks go out as raw bytes, one per tick, with no reply checked until the
@@ -634,7 +634,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.VERIFY_SECTOR_STATE
 
-                    lblStatus.Text = "Verifing Sector " & sectorNumber.ToString & " of " & lastSectorNumber.ToString & " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                    lblStatus.Text = "Verifing Sector " & sectorNumber.ToString & " of " & lastSectorNumber.ToString & " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                     Me.Update()
 
                 Catch ex As Exception
@@ -674,7 +674,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 tmrStateMachine.Interval = 1
 
                 lblRetryRate.Text = ""
-                lblStatus.Text = "Verifing Sector " & sectorNumber.ToString & " of " & lastSectorNumber.ToString & " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Verifing Sector " & sectorNumber.ToString & " of " & lastSectorNumber.ToString & " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -716,7 +716,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 ' The interval goes back from the 1 used for data transfer to 250 for the
                 ' remaining single commands.
                 tmrStateMachine.Interval = 250
-                lblStatus.Text = "Change to normal programming mode for Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Change to normal programming mode for Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -734,7 +734,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 End Try
 
             Case STATE_MACHINE.SET_VOLUME_HIGH_STATE
-                lblStatus.Text = "Setting volume high (70) using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting volume high (70) using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -752,7 +752,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 End Try
 
             Case STATE_MACHINE.SET_HORN_OFF_STATE
-                lblStatus.Text = "Setting horn off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting horn off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -768,7 +768,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 End Try
 
             Case STATE_MACHINE.SET_BELL_OFF_STATE
-                lblStatus.Text = "Setting bell off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting bell off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -788,7 +788,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 End Try
 
             Case STATE_MACHINE.SET_TIU_SCAN_ENABLE_STATE
-                lblStatus.Text = "Setting TIU scan enable using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting TIU scan enable using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -823,7 +823,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 End Try
 
             Case STATE_MACHINE.COMPLETE_STATE
-                lblStatus.Text = "Completed Sending Serial Number Data to Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Completed Sending Serial Number Data to Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 

@@ -64,7 +64,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                         lblFileLoaded.Text = dlgOpenSoundFile.FileName
                     Else
                         ' Display file name with max of 47 chars
-                        lblFileLoaded.Text = "..." & Strings.Right(dlgOpenSoundFile.FileName.ToString, 47)
+                        lblFileLoaded.Text = "..." & Strings.Right(dlgOpenSoundFile.FileName, 47)
                     End If
                     lblFileType.Text = m_MELMEZASoundFileAccess.m_fileEngineType
                     lblFileMemory.Text = m_MELMEZASoundFileAccess.m_fileMemorySize
@@ -191,7 +191,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
             Case STATE_MACHINE.SEARCH_FOR_TIU_STATE
                 ' Find the TIU looking forit on EVERY combination of COM port, locking at 57600 Baud, Pin states.
                 ' Look for the acknowledge from the Y1 command
-                lblStatus.Text = "Searching for TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString & " ".PadRight(passwordSentCount, "."c)
+                lblStatus.Text = "Searching for TIU on " & m_EngineSerialPortAccess.m_comPort.PortName & " ".PadRight(passwordSentCount, "."c)
 
                 passwordSentCount = passwordSentCount + 1
 
@@ -238,7 +238,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
             Case STATE_MACHINE.GET_PASSWORD_STATE
                 ' Go unlock the TIU with the password
-                lblStatus.Text = "Unlocking the TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Unlocking the TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
 
@@ -260,15 +260,15 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                 pnlInstructions.Visible = False
                 pnlStatus.Visible = True
 
-                lblTIUFound.Text = "TIU FOUND ON " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblTIUFound.Text = "TIU FOUND ON " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 ' Storing the found port means ComPort is no longer "Auto". Later passes through
                 ' OPEN_PORT_STATE, including the restart after a low quality reading, reopen this
                 ' port instead of walking the port list.
-                My.Settings.ComPort = m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                My.Settings.ComPort = m_EngineSerialPortAccess.m_comPort.PortName
 
                 ' Send the Scan disable command, X0
-                lblStatus.Text = "Disabling Scan using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Disabling Scan using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
 
@@ -297,7 +297,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
             Case STATE_MACHINE.CLEAR_CONSIST_STATE
                 ' Clear the the Consist via TIU
-                lblStatus.Text = "Clear Consist for TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Clear Consist for TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -321,7 +321,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
             Case STATE_MACHINE.CHECK_FOR_ENGINES_STATE
                 ' Check for engines on the track
-                lblStatus.Text = "Checking for Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Checking for Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -374,7 +374,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
             Case STATE_MACHINE.SET_WORKING_ADDRESS_STATE
                 ' Set the working engine address
                 lblStatus.Text = "Setting working engine address " &
-                    m_engineAddressDisplay & " using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                    m_engineAddressDisplay & " using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -399,7 +399,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
             Case STATE_MACHINE.SET_SCS_MODE_STATE
                 ' Set the TIU to SCS mode
-                lblStatus.Text = "Setting SCS mode of TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting SCS mode of TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -423,7 +423,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
             Case STATE_MACHINE.SET_THROTTLE_STATE
                 ' Set the throttle to Zero
-                lblStatus.Text = "Setting throttle off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting throttle off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -447,7 +447,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
             Case STATE_MACHINE.SET_VOLUME_STATE
                 ' Set the engine volume to zero
-                lblStatus.Text = "Setting volume off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting volume off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -471,7 +471,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
             Case STATE_MACHINE.SET_LIGHTS_STATE
                 ' Set the engine lights to off
-                lblStatus.Text = "Setting lights off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting lights off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -498,7 +498,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                 'tiuQuality -- if less than 95% warn user the TIU connection is 
                 ' bad or the engine is not on the track the TIU can read or BONT SUPPORT THE TIU.
 
-                lblStatus.Text = "Checking quality of connection using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Checking quality of connection using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -541,7 +541,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
             Case STATE_MACHINE.GET_ENGINE_TYPE_STATE
                 ' Get the Engine type
-                lblStatus.Text = "Getting Engine type using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Getting Engine type using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -603,7 +603,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
             Case STATE_MACHINE.LONG_ADDRESS_SUPPORT_STATE
                 ' Determine long address support of the TIU
-                lblStatus.Text = "Determine long address support with TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Determine long address support with TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -645,7 +645,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
             Case STATE_MACHINE.ENGINE_MEMORY_SIZE_STATE
                 ' Get the Engine memory size
-                lblStatus.Text = "Determine Engine memory size with TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Determine Engine memory size with TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -693,7 +693,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
             Case STATE_MACHINE.TRANSFER_MFG_DATA_STATE
                 ' Transfer the current Mfg data from the engine for preservation,
                 ' Then load in the new SN data
-                lblStatus.Text = "Transfer SN Data from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Transfer SN Data from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -730,7 +730,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
             Case STATE_MACHINE.DEALER_INSERT_LOADER_INFO_STATE
                 ' Add the Loader data to the Engine to mark the file loaded and the dealer that loaded the file.
 
-                lblStatus.Text = "Sending Loader Data to Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Sending Loader Data to Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -763,7 +763,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                 ' Transfer the current Odometer data from Engine for preservation, 
                 ' Then load in the new SN data
-                lblStatus.Text = "Transfer Odometer Data from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Transfer Odometer Data from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -794,7 +794,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                 ' Transfer the current Chronometer data from Engine for preservation, 
                 ' Then load in the new SN data
-                lblStatus.Text = "Transfer Chrono Data from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Transfer Chrono Data from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -855,7 +855,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
             Case STATE_MACHINE.CALCULATE_CHECKSUM_STATE
                 ' Do the checksum of all the super sectors to ensure the data is good
-                lblStatus.Text = "Calculate Checksum Data from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Calculate Checksum Data from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -882,7 +882,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
             Case STATE_MACHINE.SET_FAST_PROGRAMMING_MODE_STATE
                 ' Set FAST programming mode for the all engines.
-                lblStatus.Text = "Change to fast programming mode for Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Change to fast programming mode for Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -913,7 +913,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                 ' Run at 1 ms per state machine call, on erase and write to engine
 
                 tmrStateMachine.Interval = 1
-                lblStatus.Text = "Sending the Sound File to the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Sending the Sound File to the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 ' Set the filename display on the progress panel
 
@@ -921,7 +921,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     lblFileName.Text = dlgOpenSoundFile.FileName
                 Else
                     ' Display the last 65 chars of the file name
-                    lblFileName.Text = "..." & Strings.Right(dlgOpenSoundFile.FileName.ToString, 65)
+                    lblFileName.Text = "..." & Strings.Right(dlgOpenSoundFile.FileName, 65)
                 End If
 
 
@@ -943,7 +943,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                 'Max char address for the file, counted in bytes.
                 pbSendDataTotal.Maximum = m_EngineSerialPortAccess.m_maxCharAddress + 2
 
-                lblStartTime.Text = "Started at: " & TimeOfDay.ToShortTimeString.ToString
+                lblStartTime.Text = "Started at: " & TimeOfDay.ToShortTimeString
 
                 m_errorMsg = ""
                 m_stateRetryCount = RETRY_COUNT
@@ -954,7 +954,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
             Case STATE_MACHINE.ERASE_SECTOR_STATE
 
-                lblStatus.Text = "Erasing Sector " & sectorIndex.ToString & " of " & numberOfSectors.ToString & " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Erasing Sector " & sectorIndex.ToString & " of " & numberOfSectors.ToString & " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -984,7 +984,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                 ' Add in slow writes to prevent errors with write sectors at high speed.
                 lblStatus.Text = "Writing Sector " & sectorIndex.ToString & " of " & numberOfSectors.ToString & " to Engine using TIU on " & _
-                                 m_EngineSerialPortAccess.m_comPort.PortName.ToString & _
+                                 m_EngineSerialPortAccess.m_comPort.PortName & _
                                  "    (" & Hex(sectorCharIndex / 2).Trim.PadLeft(5, "0"c) & ")"
                 clbStatus.Items.Insert(0, lblStatus.Text)
 
@@ -1050,7 +1050,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                 ' and serial write to the engine
 
                 lblStatus.Text = "Writing Sector " & sectorIndex.ToString & " of " & numberOfSectors.ToString & " to Engine using TIU on " & _
-                                 m_EngineSerialPortAccess.m_comPort.PortName.ToString & _
+                                 m_EngineSerialPortAccess.m_comPort.PortName & _
                                  "    (" & Hex(sectorCharIndex / 2).Trim.PadLeft(5, "0"c) & ")"
 
                 Try
@@ -1092,7 +1092,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     m_PresentState = STATE_MACHINE.VERIFY_SECTOR_STATE
 
 
-                    lblStatus.Text = "Verifing Sector " & sectorIndex.ToString & " of " & numberOfSectors.ToString & " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                    lblStatus.Text = "Verifing Sector " & sectorIndex.ToString & " of " & numberOfSectors.ToString & " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                     'Update the status box 
                     Me.Update()
                 Catch ex As Exception
@@ -1139,7 +1139,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                 lblRetryRate.Text = ""
 
 
-                lblStatus.Text = "Verifing Sector " & sectorIndex.ToString & " of " & numberOfSectors.ToString & " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Verifing Sector " & sectorIndex.ToString & " of " & numberOfSectors.ToString & " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -1203,7 +1203,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                 tmrStateMachine.Interval = 1
 
                 lblStatus.Text = "Sending HO Engine EE data using TIU on " & _
-                                m_EngineSerialPortAccess.m_comPort.PortName.ToString & "   (" & Hex(paramBlockIndex).Trim.PadLeft(2, "0"c) & ")"
+                                m_EngineSerialPortAccess.m_comPort.PortName & "   (" & Hex(paramBlockIndex).Trim.PadLeft(2, "0"c) & ")"
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -1222,8 +1222,8 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     End If
 
                     ' Get the high data byte and the low data byte
-                    cmd = Chr(m_MELMEZASoundFileAccess.m_dataCharSet(paramBlockAddr + ((paramBlockIndex And &H7F) * 2))).ToString() & _
-                          Chr(m_MELMEZASoundFileAccess.m_dataCharSet(paramBlockAddr + ((paramBlockIndex And &H7F) * 2) + 1)).ToString()
+                    cmd = Chr(m_MELMEZASoundFileAccess.m_dataCharSet(paramBlockAddr + ((paramBlockIndex And &H7F) * 2))) & _
+                          Chr(m_MELMEZASoundFileAccess.m_dataCharSet(paramBlockAddr + ((paramBlockIndex And &H7F) * 2) + 1))
 
                     m_EngineSerialPortAccess.WriteHOEngineEEParameters(paramBlockIndex, cmd)
 
@@ -1260,7 +1260,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                 ' Change the Engine to Normal programming  mode now.
                 tmrStateMachine.Interval = 250
-                lblStatus.Text = "Change to normal programming mode for Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Change to normal programming mode for Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -1287,7 +1287,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
             Case STATE_MACHINE.ERASE_PARAMETER_SECTORS_STATE
                 ' Erase the factory reset sectors.
-                lblStatus.Text = "Erase Parameter Sectors from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Erase Parameter Sectors from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -1319,7 +1319,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
             Case STATE_MACHINE.FACTORY_RESET_STATE
 
-                lblStatus.Text = "Reseting Factory defaults on Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Reseting Factory defaults on Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -1358,7 +1358,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
             Case STATE_MACHINE.SET_WORKING_ADDRESS_AGAIN_STATE
                 ' Set the working engine address again
-                lblStatus.Text = "Setting working engine address " & m_engineAddressDisplay & " using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting working engine address " & m_engineAddressDisplay & " using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -1385,7 +1385,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
             Case STATE_MACHINE.SET_SCS_MODE_AGAIN_STATE
                 ' Set the TIU to SCS mode again
-                lblStatus.Text = "Setting SCS mode of TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting SCS mode of TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -1411,7 +1411,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
             Case STATE_MACHINE.SET_VOLUME_LOW_STATE
                 ' Set the engine volume low
-                lblStatus.Text = "Setting volume low (10) using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting volume low (10) using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -1435,7 +1435,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
             Case STATE_MACHINE.SET_VOLUME_HIGH_STATE
                 ' Increase volume to hight for testing sound
-                lblStatus.Text = "Setting volume high (70) using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting volume high (70) using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -1462,7 +1462,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
             ' engine set to forward with d0.
             Case STATE_MACHINE.SET_DIRECTION_FWD_STATE
                 ' Set the engine direction to forward
-                lblStatus.Text = "Setting direction forward using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting direction forward using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -1485,7 +1485,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
             Case STATE_MACHINE.SET_DIRECTION_REV_STATE
                 ' Set the engine direction to reverse
-                lblStatus.Text = "Setting direction reverse using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting direction reverse using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -1509,7 +1509,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
             Case STATE_MACHINE.SET_DIRECTION_FWD_AGAIN_STATE
                 ' Set the engine direction to forward
-                lblStatus.Text = "Setting direction foward using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting direction foward using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -1534,7 +1534,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
             Case STATE_MACHINE.SET_HORN_OFF_STATE
                 ' Turn the horn off.
-                lblStatus.Text = "Setting horn off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting horn off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -1559,7 +1559,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
             Case STATE_MACHINE.SET_BELL_OFF_STATE
                 ' Turn the bell off.
-                lblStatus.Text = "Setting bell off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting bell off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -1583,7 +1583,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
             Case STATE_MACHINE.SET_TIU_SCAN_ENABLE_STATE
                 ' Send the Scan enable command, X1
-                lblStatus.Text = "Setting TIU scan enable using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting TIU scan enable using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -1631,7 +1631,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
             Case STATE_MACHINE.COMPLETE_STATE
                 ' Tell the user the file has been loaded
-                lblStatus.Text = "Completed Sending Sound file to Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Completed Sending Sound file to Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()

@@ -405,7 +405,7 @@ Public Class mdiLoaderParent
             ' item and the separator before the Communications Window item.
             Dim SerialPorts(My.Computer.Ports.SerialPortNames.Count - 1) As String
             For idx = 0 To My.Computer.Ports.SerialPortNames.Count - 1
-                SerialPorts(idx) = My.Computer.Ports.SerialPortNames.Item(idx).ToString
+                SerialPorts(idx) = My.Computer.Ports.SerialPortNames.Item(idx)
             Next idx
             Array.Sort(SerialPorts)                     'sort on port name
             For idx = 0 To SerialPorts.Length - 1
@@ -578,7 +578,7 @@ Public Class mdiLoaderParent
     Private Sub mdiLoaderParent_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
 
         ' Store the name into the title of the form
-        Me.Text = My.Application.Info.Title.ToString
+        Me.Text = My.Application.Info.Title
 
         Dim mypath As String
 
