@@ -14,8 +14,8 @@ Public Class class_EngineSerialPort
     Public m_sectorArray1MB() As String = {"0", "4000", "6000", "8000", "10000", "20000", "30000", "40000", "50000", "60000", "70000", "80000", "90000", "A0000", "B0000", "C0000", "D0000", "E0000", "F0000", "100000"}
     Public m_sectorArray2MB() As String = {"0", "2000", "4000", "6000", "8000", "10000", "20000", "30000", "40000", "50000", "60000", "70000", "80000", "90000", "A0000", "B0000", "C0000", "D0000", "E0000", "F0000", _
                                            "100000", "110000", "120000", "130000", "140000", "150000", "160000", "170000", "180000", "190000", "1A0000", "1B0000", "1C0000", "1D0000", "1E0000", "1F0000", "200000"}
-    Public m_numOfSectorsIn1MB As Integer = 18
-    Public m_numOfSectorsIn2MB As Integer = 35
+    Public m_lastSectorIn1MB As Integer = 18
+    Public m_lastSectorIn2MB As Integer = 35
 
     Private Const TIU_PASSWORD As String = "7391"
     ' Byte addresses in sector 0, clear of the serial-number record (bytes 7634-7895).

@@ -40,14 +40,14 @@ Public Class class_MELMEZASoundFile
 
         Dim addr As Integer = 0
         Dim j As Integer = 0
-        Dim fileDataByte As Byte
+        Dim nibble As Byte
         For j = 0 To fileData.Length - 1
-            fileDataByte = CByte((CInt(fileData(j)) And &HF0I) >> 4)
+            nibble = CByte((CInt(fileData(j)) And &HF0I) >> 4)
             ' Values 10-15 map to 'A'-'F' (10+55=65), others to '0'-'9'; byte &H3C becomes "3C".
-            m_dataCharSet(addr) = CByte(IIf(fileDataByte >= 10I, fileDataByte + 55I, fileDataByte + 48I))
+            m_dataCharSet(addr) = CByte(IIf(nibble >= 10I, nibble + 55I, nibble + 48I))
             addr += 1
-            fileDataByte = CByte(fileData(j) And &HF)
-            m_dataCharSet(addr) = CByte(IIf(fileDataByte >= 10I, fileDataByte + 55I, fileDataByte + 48I))
+            nibble = CByte(fileData(j) And &HF)
+            m_dataCharSet(addr) = CByte(IIf(nibble >= 10I, nibble + 55I, nibble + 48I))
             addr += 1
         Next
 

@@ -52,18 +52,18 @@ Public Class dlgDealerLogin
                 Else
                     'Getting Here means the file does exist.
                     'Read the Dealer Files First Log File Entry To Check This Dealer's Info
-                    Dim loggerString As String() = Nothing
+                    Dim lastLineFields As String() = Nothing
                     Dim tabData As String = ControlChars.Tab
                     Using logReader As New Microsoft.VisualBasic.FileIO.TextFieldParser(dlrLogFile)
                         logReader.SetDelimiters(New String() {tabData})
                         ' Only the fields of the last line are kept.
                         While Not logReader.EndOfData
-                            loggerString = logReader.ReadFields()
+                            lastLineFields = logReader.ReadFields()
                             'Just reading to the end of the file for the time being. Should be a single line in the log.
                         End While
                     End Using
                     ' An empty file, such as one just created by dlgDealerInit, gives no fields.
-                    If loggerString Is Nothing Then
+                    If lastLineFields Is Nothing Then
                         'No Log Data, let's not roll the numbers.
                         My.Settings.DealerNumber = mtxtLoginNumber.Text.Trim
                         My.Settings.LastSerialNumber = "70000"
@@ -71,11 +71,11 @@ Public Class dlgDealerLogin
                     Else
                         'Security issue + sanity check. Does this dealer whose info we found respect 
                         'the 70000 - 79999 numbering scheme?
-                        If Strings.Right(loggerString(3), 5) < "70000" Or Strings.Right(loggerString(3), 5) > "79999" Then
+                        If Strings.Right(lastLineFields(3), 5) < "70000" Or Strings.Right(lastLineFields(3), 5) > "79999" Then
                             MsgBox("That Dealer Number File Format is Invalid." + ControlChars.NewLine + ControlChars.NewLine + "Try again or call for Technical Assistance.", MsgBoxStyle.Critical)
                         Else
                             My.Settings.DealerNumber = mtxtLoginNumber.Text.Trim
-                            My.Settings.LastSerialNumber = Strings.Right(loggerString(3), 5)
+                            My.Settings.LastSerialNumber = Strings.Right(lastLineFields(3), 5)
                             Me.Close()
                         End If
                     End If

@@ -51,10 +51,10 @@ Public Class frmAutoSearchForTIU
     End Sub
 
     Private Sub tmrStateMachine_Tick(sender As Object, e As EventArgs) Handles tmrStateMachine.Tick
-        ' Static locals keep their values between ticks. comPortsCount starts at -1, which means
+        ' Static locals keep their values between ticks. portIndex starts at -1, which means
         ' no port has been tried yet.
-        Static comPortsCount As Integer = -1
-        Static WindowCount As Integer = 0
+        Static portIndex As Integer = -1
+        Static dotCount As Integer = 0
 
         Dim aComPort As String
 
@@ -70,7 +70,7 @@ Public Class frmAutoSearchForTIU
                 btnStartTIUSearch.Visible = False
                 pnlInstructions.Visible = True
                 btnCancel.Visible = True
-                WindowCount = 0
+                dotCount = 0
 
                 m_PresentState = STATE_MACHINE.GET_PORTS_STATE
 
@@ -81,20 +81,20 @@ Public Class frmAutoSearchForTIU
                     m_PresentState = STATE_MACHINE.CANCEL_STATE
                 Else
                     ' Loop through the com Ports
-                    If comPortsCount = -1 Then
+                    If portIndex = -1 Then
                         ' Ports are tried from the last name down to the first, then wrap around.
                         ' With 3 ports the order is indexes 2, 1, 0, 2, and so on.
-                        comPortsCount = My.Computer.Ports.SerialPortNames.Count - 1
+                        portIndex = My.Computer.Ports.SerialPortNames.Count - 1
                     Else
-                        comPortsCount -= 1
-                        If comPortsCount < 0 OrElse comPortsCount >= My.Computer.Ports.SerialPortNames.Count Then
-                            comPortsCount = My.Computer.Ports.SerialPortNames.Count - 1
+                        portIndex -= 1
+                        If portIndex < 0 OrElse portIndex >= My.Computer.Ports.SerialPortNames.Count Then
+                            portIndex = My.Computer.Ports.SerialPortNames.Count - 1
                         End If
                     End If
                     m_PresentState = STATE_MACHINE.OPEN_PORT_STATE
                 End If
             Case STATE_MACHINE.OPEN_PORT_STATE
-                aComPort = My.Computer.Ports.SerialPortNames.Item(comPortsCount)
+                aComPort = My.Computer.Ports.SerialPortNames.Item(portIndex)
                 Try
 
                     ' SerialPort won't let PortName change while the port is open, so close it
@@ -116,16 +116,16 @@ Public Class frmAutoSearchForTIU
                     End If
                 End Try
             Case STATE_MACHINE.SEARCH_FOR_TIU_STATE
-                ' The trail grows by one dot per tick. With WindowCount at 4 it reads " ...".
-                lblStatus.Text = "Searching for TIU on " & m_EngineSerialPortAccess.m_comPort.PortName & " ".PadRight(WindowCount, "."c)
-                WindowCount += 1
+                ' The trail grows by one dot per tick. With dotCount at 4 it reads " ...".
+                lblStatus.Text = "Searching for TIU on " & m_EngineSerialPortAccess.m_comPort.PortName & " ".PadRight(dotCount, "."c)
+                dotCount += 1
                 ' The timer interval is 250 ms, so this warning comes after about 51 polls
                 ' (roughly 13 s plus reply time). The count then restarts.
-                If WindowCount > 50 Then
+                If dotCount > 50 Then
                     MsgBox("WARNING: The program is having a hard time finding a TIU connected." & vbCrLf & _
                             "Confirm that all the connections are correct and cycle power on the TIU.", _
                           vbExclamation + vbOKOnly)
-                    WindowCount = 0
+                    dotCount = 0
                 End If
                 Update()
                 Try
@@ -199,7 +199,7 @@ Public Class frmAutoSearchForTIU
 
     Private Sub btnStartTIUSearch_Click(sender As Object, e As EventArgs) Handles btnStartTIUSearch.Click
 
-        ' comPortsCount is not reset here, so a new start carries on from the last port tried.
+        ' portIndex is not reset here, so a new start carries on from the last port tried.
         m_PresentState = STATE_MACHINE.PREP_FOR_GET_PORTS_STATE
         tmrStateMachine.Enabled = True
     End Sub

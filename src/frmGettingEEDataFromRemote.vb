@@ -58,9 +58,9 @@ Public Class frmGettingEEDataFromRemote
     Private Sub tmrStateMachine_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrStateMachine.Tick
         ' Static locals keep their values between ticks for this form instance, including the port
         ' index and the timeout counter.
-        Static m_CurrentReadAddress As Integer = 0
-        Static COM_PORT As Integer = -1
-        Static timeOut_Cycle_Max As Integer = 50
+        Static currentReadAddress As Integer = 0
+        Static portIndex As Integer = -1
+        Static timeoutTicksLeft As Integer = 50
         Static dotCount As Integer = 0
 
         ' The timer is stopped for the whole tick so a slow step (a dialog, a message box or a
@@ -103,12 +103,12 @@ Public Class frmGettingEEDataFromRemote
                 Else
                     ' Ports are tried from the last to the first and then wrap. With 3 ports the
                     ' order is 2, 1, 0, 2 and so on.
-                    If COM_PORT = -1 Then
-                        COM_PORT = My.Computer.Ports.SerialPortNames.Count - 1
+                    If portIndex = -1 Then
+                        portIndex = My.Computer.Ports.SerialPortNames.Count - 1
                     Else
-                        COM_PORT = COM_PORT - 1
-                        If COM_PORT < 0 OrElse COM_PORT >= My.Computer.Ports.SerialPortNames.Count Then
-                            COM_PORT = My.Computer.Ports.SerialPortNames.Count - 1
+                        portIndex = portIndex - 1
+                        If portIndex < 0 OrElse portIndex >= My.Computer.Ports.SerialPortNames.Count Then
+                            portIndex = My.Computer.Ports.SerialPortNames.Count - 1
                         End If
                     End If
                     m_PresentState = STATE_MACHINE.OPEN_PORT_STATE
@@ -119,7 +119,7 @@ Public Class frmGettingEEDataFromRemote
                 ' With a fixed port setting, the cycling index is ignored and the same port is
                 ' tried every time.
                 If My.Settings.ComPort = "Auto" Then
-                    portName = My.Computer.Ports.SerialPortNames.Item(COM_PORT)
+                    portName = My.Computer.Ports.SerialPortNames.Item(portIndex)
                 Else
                     portName = My.Settings.ComPort
                 End If
@@ -195,24 +195,24 @@ Public Class frmGettingEEDataFromRemote
                 lblFileName.Text = dlgSaveEEDataFile.FileName
                 lblStartTime.Text = "Started at: " & TimeOfDay.ToShortTimeString
                 ' The bars are set up only when starting from address 0.
-                If m_CurrentReadAddress = START_ADDRESS Then
-                    m_CurrentReadAddress = START_ADDRESS
+                If currentReadAddress = START_ADDRESS Then
+                    currentReadAddress = START_ADDRESS
                     pbSendData.Minimum = 0
                     pbSendData.Maximum = END_ADDRESS
                     pbSendDataTotal.Minimum = 0
                     pbSendDataTotal.Maximum = END_ADDRESS
-                    lblStatus.Text = "Getting the EE Data from the Remote using TIU on " & m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName & "  (" & Hex(m_CurrentReadAddress).Trim.PadLeft(4, "0"c) & ")"
+                    lblStatus.Text = "Getting the EE Data from the Remote using TIU on " & m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName & "  (" & Hex(currentReadAddress).Trim.PadLeft(4, "0"c) & ")"
                 End If
                 ' With the 10 ms interval, 250 ticks without a full packet is roughly 2.5 seconds.
                 ' That costs one retry out of RETRY_COUNT.
-                timeOut_Cycle_Max = 250
+                timeoutTicksLeft = 250
 
                 m_errorMsg = ""
                 m_stateRetryCount = RETRY_COUNT
                 m_PresentState = STATE_MACHINE.READ_DATA_STATE
 
             Case STATE_MACHINE.READ_DATA_STATE
-                lblStatus.Text = "Getting the EE Data from the Remote using TIU on " & m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName & "  (" & Hex(m_CurrentReadAddress).Trim.PadLeft(4, "0"c) & ")"
+                lblStatus.Text = "Getting the EE Data from the Remote using TIU on " & m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName & "  (" & Hex(currentReadAddress).Trim.PadLeft(4, "0"c) & ")"
                 Me.Update()
                 Dim bytes_to_read As Integer
                 bytes_to_read = m_TIURemoteEEDataSerialPortAccess.m_comPort.BytesToRead
@@ -220,23 +220,23 @@ Public Class frmGettingEEDataFromRemote
                 ' bytes. The block is only read once that many bytes are waiting.
                 If bytes_to_read >= ADDRESS_SIZE + DATA_SIZE + CHECKSUM_SIZE Then
                     Try
-                        Dim returnAddressedValue As Integer
-                        returnAddressedValue = m_TIURemoteEEDataSerialPortAccess.ReadDataBlock(m_CurrentReadAddress, ADDRESS_SIZE + DATA_SIZE + CHECKSUM_SIZE)
-                        pbSendDataTotal.Value = m_CurrentReadAddress
+                        Dim lastPacketAddress As Integer
+                        lastPacketAddress = m_TIURemoteEEDataSerialPortAccess.ReadDataBlock(currentReadAddress, ADDRESS_SIZE + DATA_SIZE + CHECKSUM_SIZE)
+                        pbSendDataTotal.Value = currentReadAddress
                         ' The inner bar wraps because of the Mod. Address 4096 gives 65536 Mod
                         ' 65535 = 1, so the bar restarts about every 256 blocks.
-                        pbSendData.Value = ((m_CurrentReadAddress * 16) Mod END_ADDRESS)
+                        pbSendData.Value = ((currentReadAddress * 16) Mod END_ADDRESS)
                         ' Example: address 32768 gives 32768 / 65535 * 100, which rounds to 50%.
                         lblProgress.Text = CInt(((pbSendDataTotal.Value - pbSendDataTotal.Minimum) / (pbSendDataTotal.Maximum - pbSendDataTotal.Minimum)) * 100).ToString & "% Complete"
                         ' The read address moves on by 16 for each block received.
-                        m_CurrentReadAddress = m_CurrentReadAddress + 16
+                        currentReadAddress = currentReadAddress + 16
                         ' Only the low 16 bits of the returned address are compared, so the
                         ' transfer ends when the remote reports address FFFF.
-                        If (returnAddressedValue And END_ADDRESS) >= END_ADDRESS Then
+                        If (lastPacketAddress And END_ADDRESS) >= END_ADDRESS Then
                             ' These statics outlive a single transfer. The address must go back to
                             ' 0 so the next run starts at the beginning and resets the progress
                             ' bars.
-                            m_CurrentReadAddress = START_ADDRESS  'Reset for Next Time we Read this Data
+                            currentReadAddress = START_ADDRESS  'Reset for Next Time we Read this Data
                             m_PresentState = STATE_MACHINE.WRITE_DATA_TO_FILE_STATE
                         Else
                             ' No acknowledgement is sent after the final block.
@@ -244,19 +244,19 @@ Public Class frmGettingEEDataFromRemote
                         End If
                         m_errorMsg = ""
                         m_stateRetryCount = RETRY_COUNT
-                        timeOut_Cycle_Max = 250
+                        timeoutTicksLeft = 250
                     Catch ex As Exception
                         m_stateRetryCount = m_stateRetryCount - 1
-                        timeOut_Cycle_Max = 250
+                        timeoutTicksLeft = 250
                         m_errorMsg = m_errorMsg & vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
                         If m_stateRetryCount <= 0 Then
                             ErrorBox(m_errorMsg)
                         End If
                     End Try
                 Else
-                    timeOut_Cycle_Max = timeOut_Cycle_Max - 1
-                    If timeOut_Cycle_Max <= 0 Then
-                        timeOut_Cycle_Max = 250
+                    timeoutTicksLeft = timeoutTicksLeft - 1
+                    If timeoutTicksLeft <= 0 Then
+                        timeoutTicksLeft = 250
                         m_stateRetryCount = m_stateRetryCount - 1
                         If m_stateRetryCount <= 0 Then
                             ErrorBox("Timeout waiting for packet length, Expected : " & (ADDRESS_SIZE + DATA_SIZE + CHECKSUM_SIZE).ToString & " Got : " & bytes_to_read.ToString)

@@ -105,7 +105,7 @@ Public Class frmGettingMfgDataFromEngine
 
     Private Sub ErrorBox(ByVal errorMessage As String)
         System.Media.SystemSounds.Asterisk.Play()
-        ' Retry and Cancel buttons, as the sibling forms show them; only Cancel ends the run.
+        ' Retry and Cancel buttons; only Cancel ends the run.
         If MsgBox("An Error has occured during " & vbCrLf & lblTitle.Text & vbCrLf & vbCrLf & _
                   "Logged as Error in" & vbCrLf & m_PresentState.ToString & vbCrLf & lblStatus.Text & vbCrLf & errorMessage, _
                   MsgBoxStyle.Question Or MsgBoxStyle.YesNo Or MsgBoxStyle.OkCancel Or MsgBoxStyle.Critical) = MsgBoxResult.Cancel Then
@@ -149,7 +149,7 @@ Public Class frmGettingMfgDataFromEngine
                         MsgBox("Critical Error. Unable to continue." & vbCrLf & "No serial ports are detected on this computer.", MsgBoxStyle.Critical)
                         m_PresentState = STATE_MACHINE.CANCEL_STATE
                     Else
-                        ' Last port first, wrapping round, as the sibling forms walk them.
+                        ' Last port first, wrapping round.
                         portIndex -= 1
                         If portIndex < 0 OrElse portIndex >= My.Computer.Ports.SerialPortNames.Count Then portIndex = My.Computer.Ports.SerialPortNames.Count - 1
                         m_PresentState = STATE_MACHINE.OPEN_PORT_STATE

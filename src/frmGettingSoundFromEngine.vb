@@ -97,12 +97,12 @@ Public Class frmGettingSoundFromEngine
 
     Private Sub tmrStateMachine_Tick(sender As System.Object, e As System.EventArgs) Handles tmrStateMachine.Tick
         ' Static locals keep their values between ticks and between runs of this form instance.
-        ' Every one except present_com_port is cleared in PREP_FOR_GET_PORTS_STATE. A retry
+        ' Every one except portIndex is cleared in PREP_FOR_GET_PORTS_STATE. A retry
         ' therefore goes on scanning from the port after the last one tried.
         Static read_address_count As Integer = START_ADDRESS
         Static HO_EE_address_count As Integer = 0
-        Static present_com_port As Integer = -1
-        Static port_loop_count As Integer = 0
+        Static portIndex As Integer = -1
+        Static dotCount As Integer = 0
 
         ' The timer is stopped during each tick so that slow serial calls and modal message boxes
         ' cannot start a second tick. It is started again at the end of the tick. CANCEL_STATE
@@ -150,7 +150,7 @@ Public Class frmGettingSoundFromEngine
                 lblEngineType.Text = "??"
 
                 HO_EE_address_count = 0
-                port_loop_count = 0
+                dotCount = 0
 
                 m_PresentState = STATE_MACHINE.GET_PORTS_STATE
             Case STATE_MACHINE.GET_PORTS_STATE
@@ -158,27 +158,27 @@ Public Class frmGettingSoundFromEngine
                     MsgBox("Critical Error. Unable to continue." & vbCrLf & "No serial ports are detected on this computer.", MsgBoxStyle.Critical)
                     m_PresentState = STATE_MACHINE.CANCEL_STATE
                 Else
-                    If (present_com_port = -1) Then
+                    If (portIndex = -1) Then
                         ' Ports are tried from the last name in the list down to the first, then
                         ' the scan wraps back to the last.
-                        present_com_port = My.Computer.Ports.SerialPortNames.Count - 1
+                        portIndex = My.Computer.Ports.SerialPortNames.Count - 1
                     Else
-                        present_com_port = present_com_port - 1
-                        If (present_com_port < 0 OrElse present_com_port >= My.Computer.Ports.SerialPortNames.Count) Then
-                            present_com_port = My.Computer.Ports.SerialPortNames.Count - 1
+                        portIndex = portIndex - 1
+                        If (portIndex < 0 OrElse portIndex >= My.Computer.Ports.SerialPortNames.Count) Then
+                            portIndex = My.Computer.Ports.SerialPortNames.Count - 1
                         End If
                     End If
                     m_PresentState = STATE_MACHINE.OPEN_PORT_STATE
                 End If
             Case STATE_MACHINE.OPEN_PORT_STATE
-                Dim present_com_port_name As String
+                Dim portName As String
 
                 ' With "Auto" the scan picks the port by index. Any other setting opens that fixed
                 ' port name on every attempt.
                 If (My.Settings.ComPort = "Auto") Then
-                    present_com_port_name = My.Computer.Ports.SerialPortNames.Item(present_com_port)
+                    portName = My.Computer.Ports.SerialPortNames.Item(portIndex)
                 Else
-                    present_com_port_name = My.Settings.ComPort
+                    portName = My.Settings.ComPort
                 End If
 
                 Try
@@ -188,13 +188,13 @@ Public Class frmGettingSoundFromEngine
                         m_EngineSerialPortAccess.m_comPort.Close()
                     End If
 
-                    m_EngineSerialPortAccess.m_comPort.PortName = present_com_port_name
+                    m_EngineSerialPortAccess.m_comPort.PortName = portName
                     m_EngineSerialPortAccess.m_comPort.BaudRate = 57600
                     m_EngineSerialPortAccess.m_comPort.Open()
 
                     m_PresentState = STATE_MACHINE.SEARCH_FOR_TIU_STATE
                 Catch ex As Exception
-                    If (MsgBox("WARNING: Unable to search for TIU on " & present_com_port_name & vbCrLf & _
+                    If (MsgBox("WARNING: Unable to search for TIU on " & portName & vbCrLf & _
                                ex.Message & vbCrLf & vbCrLf & "Another running program may be using this port.", MsgBoxStyle.OkCancel Or MsgBoxStyle.Exclamation Or MsgBoxStyle.Question) = vbOK) Then
                         ' OK moves on to the next port in the list, and Cancel ends the process.
                         m_PresentState = STATE_MACHINE.GET_PORTS_STATE
@@ -207,16 +207,16 @@ Public Class frmGettingSoundFromEngine
                 ' " ..", and 0 or 1 gives " ".
                 lblStatus.Text = "Searching for TIU on " & _
                                   m_EngineSerialPortAccess.m_comPort.PortName & _
-                                  " ".PadRight(port_loop_count, "."c)
-                port_loop_count = port_loop_count + 1
+                                  " ".PadRight(dotCount, "."c)
+                dotCount = dotCount + 1
 
 
                 ' The user is warned after 50 failed attempts, and the count then starts over so
                 ' the warning repeats every 50 attempts.
-                If (port_loop_count > 50) Then
+                If (dotCount > 50) Then
                     MsgBox("WARNING: The program is having a hard time finding a TIU connected." & vbNewLine & _
                            "Confirm that all the connections are correct and cycle power on the TIU.", MsgBoxStyle.Exclamation)
-                    port_loop_count = 0
+                    dotCount = 0
                 End If
 
                 clbStatus.Items.Insert(0, lblStatus.Text)

@@ -55,8 +55,8 @@ Public Class frmSendingCodeToTIU
     End Sub
 
     Private Sub tmrStateMachine_Tick(sender As System.Object, e As System.EventArgs) Handles tmrStateMachine.Tick
-        Static present_com_port As Integer = -1
-        Static port_loop_count As Integer = 0
+        Static portIndex As Integer = -1
+        Static dotCount As Integer = 0
 
         ' Stopped while a tick runs, so slow serial calls and message boxes cannot start another.
         tmrStateMachine.Enabled = False
@@ -82,7 +82,7 @@ Public Class frmSendingCodeToTIU
                 m_address = 0
                 pbSendData.Maximum = m_code.Length
                 pbSendData.Value = 0
-                port_loop_count = 0
+                dotCount = 0
                 m_PresentState = STATE_MACHINE.GET_PORTS_STATE
 
             Case STATE_MACHINE.GET_PORTS_STATE
@@ -91,30 +91,30 @@ Public Class frmSendingCodeToTIU
                     m_PresentState = STATE_MACHINE.CANCEL_STATE
                 Else
                     ' Ports are tried from the last name down to the first, then around again.
-                    present_com_port -= 1
-                    If (present_com_port < 0 OrElse present_com_port >= My.Computer.Ports.SerialPortNames.Count) Then
-                        present_com_port = My.Computer.Ports.SerialPortNames.Count - 1
+                    portIndex -= 1
+                    If (portIndex < 0 OrElse portIndex >= My.Computer.Ports.SerialPortNames.Count) Then
+                        portIndex = My.Computer.Ports.SerialPortNames.Count - 1
                     End If
                     m_PresentState = STATE_MACHINE.OPEN_PORT_STATE
                 End If
 
             Case STATE_MACHINE.OPEN_PORT_STATE
-                Dim present_com_port_name As String
+                Dim portName As String
                 If (My.Settings.ComPort = "Auto") Then
-                    present_com_port_name = My.Computer.Ports.SerialPortNames.Item(present_com_port)
+                    portName = My.Computer.Ports.SerialPortNames.Item(portIndex)
                 Else
-                    present_com_port_name = My.Settings.ComPort
+                    portName = My.Settings.ComPort
                 End If
                 Try
                     If (m_EngineSerialPortAccess.m_comPort.IsOpen) Then
                         m_EngineSerialPortAccess.m_comPort.Close()
                     End If
-                    m_EngineSerialPortAccess.m_comPort.PortName = present_com_port_name
+                    m_EngineSerialPortAccess.m_comPort.PortName = portName
                     m_EngineSerialPortAccess.m_comPort.BaudRate = 57600
                     m_EngineSerialPortAccess.m_comPort.Open()
                     m_PresentState = STATE_MACHINE.SEARCH_FOR_TIU_STATE
                 Catch ex As Exception
-                    If (MsgBox("WARNING: Unable to search for TIU on " & present_com_port_name & vbCrLf & _
+                    If (MsgBox("WARNING: Unable to search for TIU on " & portName & vbCrLf & _
                                ex.Message & vbCrLf & vbCrLf & "Another running program may be using this port.", MsgBoxStyle.OkCancel Or MsgBoxStyle.Exclamation Or MsgBoxStyle.Question) = vbOK) Then
                         m_PresentState = STATE_MACHINE.GET_PORTS_STATE
                     Else
@@ -123,12 +123,12 @@ Public Class frmSendingCodeToTIU
                 End Try
 
             Case STATE_MACHINE.SEARCH_FOR_TIU_STATE
-                lblStatus.Text = "Searching for TIU on " & m_EngineSerialPortAccess.m_comPort.PortName & " ".PadRight(port_loop_count, "."c)
-                port_loop_count += 1
-                If (port_loop_count > 50) Then
+                lblStatus.Text = "Searching for TIU on " & m_EngineSerialPortAccess.m_comPort.PortName & " ".PadRight(dotCount, "."c)
+                dotCount += 1
+                If (dotCount > 50) Then
                     MsgBox("WARNING: The program is having a hard time finding a TIU connected." & vbNewLine & _
                            "Confirm that all the connections are correct and cycle power on the TIU.", MsgBoxStyle.Exclamation)
-                    port_loop_count = 0
+                    dotCount = 0
                 End If
                 Me.Update()
                 Try

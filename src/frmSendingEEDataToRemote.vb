@@ -45,8 +45,8 @@ Public Class frmSendingEEDataToRemote
     End Sub
 
     Private Sub tmrStateMachine_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrStateMachine.Tick
-        Static m_CurrentSendAddress As Integer = 0
-        Static COM_PORT As Integer = -1
+        Static currentSendAddress As Integer = 0
+        Static portIndex As Integer = -1
         Static dotCount As Integer = 0
 
         tmrStateMachine.Enabled = False
@@ -84,12 +84,12 @@ Public Class frmSendingEEDataToRemote
                     MsgBox("Critical Error. Unable to continue." & vbCrLf & "No serial ports are detected on this computer.", vbCritical)
                     m_PresentState = STATE_MACHINE.CANCEL_STATE
                 Else
-                    If COM_PORT = -1 Then
-                        COM_PORT = My.Computer.Ports.SerialPortNames.Count - 1
+                    If portIndex = -1 Then
+                        portIndex = My.Computer.Ports.SerialPortNames.Count - 1
                     Else
-                        COM_PORT = COM_PORT - 1
-                        If COM_PORT < 0 OrElse COM_PORT >= My.Computer.Ports.SerialPortNames.Count Then
-                            COM_PORT = My.Computer.Ports.SerialPortNames.Count - 1
+                        portIndex = portIndex - 1
+                        If portIndex < 0 OrElse portIndex >= My.Computer.Ports.SerialPortNames.Count Then
+                            portIndex = My.Computer.Ports.SerialPortNames.Count - 1
                         End If
                     End If
                     m_PresentState = STATE_MACHINE.OPEN_PORT_STATE
@@ -98,7 +98,7 @@ Public Class frmSendingEEDataToRemote
             Case STATE_MACHINE.OPEN_PORT_STATE
                 Dim portName As String
                 If My.Settings.ComPort = "Auto" Then
-                    portName = My.Computer.Ports.SerialPortNames.Item(COM_PORT)
+                    portName = My.Computer.Ports.SerialPortNames.Item(portIndex)
                 Else
                     portName = My.Settings.ComPort
                 End If
@@ -164,7 +164,7 @@ Public Class frmSendingEEDataToRemote
                 pnlProgramming.Visible = True
                 lblFileName.Text = dlgOpenEEDataFile.FileName
                 lblStartTime.Text = "Started at: " & TimeOfDay.ToShortTimeString
-                m_CurrentSendAddress = START_ADDRESS
+                currentSendAddress = START_ADDRESS
                 pbSendData.Minimum = 0
                 pbSendData.Maximum = END_ADDRESS
                 pbSendDataTotal.Minimum = 0
@@ -175,15 +175,15 @@ Public Class frmSendingEEDataToRemote
                 m_PresentState = STATE_MACHINE.SEND_DATA_STATE
 
             Case STATE_MACHINE.SEND_DATA_STATE
-                lblStatus.Text = "Sending the file to the Remote using TIU on " & m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName & "  (" & Hex(m_CurrentSendAddress).PadLeft(4, "0"c) & ")"
+                lblStatus.Text = "Sending the file to the Remote using TIU on " & m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName & "  (" & Hex(currentSendAddress).PadLeft(4, "0"c) & ")"
                 Me.Update()
                 Try
-                    m_TIURemoteEEDataSerialPortAccess.SendDataBlock(m_CurrentSendAddress)
-                    pbSendDataTotal.Value = m_CurrentSendAddress
-                    pbSendData.Value = ((m_CurrentSendAddress * 16) Mod END_ADDRESS)
-                    lblProgress.Text = CInt(m_CurrentSendAddress / END_ADDRESS * 100).ToString & "% Complete"
-                    m_CurrentSendAddress = m_CurrentSendAddress + 16
-                    If m_CurrentSendAddress > END_ADDRESS Then
+                    m_TIURemoteEEDataSerialPortAccess.SendDataBlock(currentSendAddress)
+                    pbSendDataTotal.Value = currentSendAddress
+                    pbSendData.Value = ((currentSendAddress * 16) Mod END_ADDRESS)
+                    lblProgress.Text = CInt(currentSendAddress / END_ADDRESS * 100).ToString & "% Complete"
+                    currentSendAddress = currentSendAddress + 16
+                    If currentSendAddress > END_ADDRESS Then
                         m_PresentState = STATE_MACHINE.COMPLETE_STATE
                     End If
                     m_errorMsg = ""

@@ -205,8 +205,8 @@ Partial Public Class frmSendingMfgDataToEngine
 		Dim nibble As Byte
 		Dim b As String
 
-		Dim destby As Integer		 ' Write Array Buffer Index Increment
-		Dim sourceby As Integer
+		Dim destIndex As Integer		 ' Write Array Buffer Index Increment
+		Dim sourceIndex As Integer
 
 		Try
 			'===========================
@@ -264,24 +264,24 @@ Partial Public Class frmSendingMfgDataToEngine
 
 			' The hex text starts at index 15268. With every field at or under its width, the
 			' record is 262 characters, so it fills indexes 15268 through 15791.
-			destby = 15268
+			destIndex = 15268
 
-			For sourceby = 0 To (WriteData.Length - 1)
+			For sourceIndex = 0 To (WriteData.Length - 1)
 
 				' Each character becomes two bytes: the ASCII codes of its high and low hex
 				' digits, in that order. For example, 'A' (0x41) is written as 52 ('4') then 49
 				' ('1'). A character whose code is above 255 makes Convert.ToByte throw, and the
 				' Catch below rewraps that error.
-				c = Convert.ToByte(Val("&H" & Hex(AscW(WriteData.Chars(sourceby))).Trim))  ' Ascii character in hex format
+				c = Convert.ToByte(Val("&H" & Hex(AscW(WriteData.Chars(sourceIndex))).Trim))  ' Ascii character in hex format
 
 				nibble = (c And &HF0) >> 4
 				' Digit values 10 to 15 become 'A' to 'F' (+55), and 0 to 9 become '0' to '9'
 				' (+48). m_byteCharArray must hold at least 15268 + 2 × WriteData.Length entries.
-				m_EngineSerialPortAccess.m_byteCharArray(destby) = IIf(nibble >= 10, nibble + 55, nibble + 48)
-				destby += 1
+				m_EngineSerialPortAccess.m_byteCharArray(destIndex) = IIf(nibble >= 10, nibble + 55, nibble + 48)
+				destIndex += 1
 				nibble = c And &HFS
-				m_EngineSerialPortAccess.m_byteCharArray(destby) = IIf(nibble >= 10, nibble + 55, nibble + 48)
-				destby += 1
+				m_EngineSerialPortAccess.m_byteCharArray(destIndex) = IIf(nibble >= 10, nibble + 55, nibble + 48)
+				destIndex += 1
 			Next
 
 

@@ -8,21 +8,21 @@ Partial Public Class frmSendingMfgDataToEngine
     ''' </summary>
     Private Sub tmrStateMachine_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmrStateMachine.Tick
         Dim portName As String
-        Dim block1Size As Integer
+        Dim finalBlockSize As Integer
         Dim response As String
         Dim engineCount As Integer
         Dim quality As Integer
         Dim writeResponse As String
-        ' Static locals keep their values between ticks; -1 in portNumber means no port has been
+        ' Static locals keep their values between ticks; -1 in portIndex means no port has been
         ' picked yet.
         Static sectorMinAddress As Integer = 0
         Static sectorMaxAddress As Integer = 0
-        Static portNumber As Integer = -1
-        Static retryMaxCount As Integer = 3
+        Static portIndex As Integer = -1
+        Static sectorRetriesLeft As Integer = 3
         Static sectorNumber As Integer = 0
         Static lastSectorNumber As Integer = 0
-        Static dataBlockRetryCount As Integer = 0
-        Static portRetryCount As Integer = 0
+        Static readAddress As Integer = 0
+        Static dotCount As Integer = 0
 
         'State Machine
         tmrStateMachine.Enabled = False
@@ -56,7 +56,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 lblMELMEZAProductNumber.Text = txtMELMEZAProductNumber.Text
                 lblCustomerName.Text = txtCustomerName.Text
                 lblPowerWarning.Visible = False
-                portRetryCount = 0
+                dotCount = 0
                 m_PresentState = STATE_MACHINE.GET_PORTS_STATE
             Case STATE_MACHINE.GET_PORTS_STATE
                 ' With no ports the state stays the same, so the error is logged again on every
@@ -67,25 +67,25 @@ Partial Public Class frmSendingMfgDataToEngine
                     Me.Update()
                 Else
                     ' Ports are tried from the last name to the first, wrapping around. With 3
-                    ' ports the order is 2, 1, 0, 2 and so on. portNumber is Static, so the
+                    ' ports the order is 2, 1, 0, 2 and so on. portIndex is Static, so the
                     ' position survives between ticks.
-                    If (portNumber = -1) Then               'First time through
-                        portNumber = My.Computer.Ports.SerialPortNames.Count - 1
+                    If (portIndex = -1) Then               'First time through
+                        portIndex = My.Computer.Ports.SerialPortNames.Count - 1
                     Else
-                        portNumber -= 1
-                        If (portNumber < 0 OrElse portNumber >= My.Computer.Ports.SerialPortNames.Count) Then
-                            portNumber = My.Computer.Ports.SerialPortNames.Count - 1
+                        portIndex -= 1
+                        If (portIndex < 0 OrElse portIndex >= My.Computer.Ports.SerialPortNames.Count) Then
+                            portIndex = My.Computer.Ports.SerialPortNames.Count - 1
                         End If
                     End If
                     m_PresentState = STATE_MACHINE.OPEN_PORT_STATE      'Go Search for TIU Program
                 End If
 
             Case STATE_MACHINE.OPEN_PORT_STATE
-                ' While the saved ComPort is not "Auto", portNumber is ignored and the same port
+                ' While the saved ComPort is not "Auto", portIndex is ignored and the same port
                 ' is retried every time. SCAN_DISABLE_STATE saves the port where the TIU was
                 ' found, which turns auto scanning off for later searches.
                 If (My.Settings.ComPort = "Auto") Then
-                    portName = My.Computer.Ports.SerialPortNames(portNumber)
+                    portName = My.Computer.Ports.SerialPortNames(portIndex)
                 Else
                     portName = My.Settings.ComPort
                 End If
@@ -113,13 +113,13 @@ Partial Public Class frmSendingMfgDataToEngine
                 ' PadRight grows the single space into a row of dots, one more per attempt. At a
                 ' count of 5 that is the space plus 4 dots; counts of 0 and 1 leave just the
                 ' space.
-                lblStatus.Text = "Searching for TIU on " & m_EngineSerialPortAccess.m_comPort.PortName & " ".PadRight(portRetryCount, "."c)
-                portRetryCount += 1
+                lblStatus.Text = "Searching for TIU on " & m_EngineSerialPortAccess.m_comPort.PortName & " ".PadRight(dotCount, "."c)
+                dotCount += 1
                 ' After 50 attempts the user is warned and the count restarts, and the search goes
                 ' on.
-                If (portRetryCount > 50) Then
+                If (dotCount > 50) Then
                     MsgBox("WARNING: The program is having a hard time finding a TIU connected." & vbCrLf & "Confirm that all the connections are correct and cycle power on the TIU.", MsgBoxStyle.Exclamation)
-                    portRetryCount = 0
+                    dotCount = 0
                 End If
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -395,18 +395,18 @@ Partial Public Class frmSendingMfgDataToEngine
                 m_errorMsg = ""
                 m_stateRetryCount = RETRY_COUNT
                 ' The offset is shown in hex padded to 4 digits, so 4096 shows as "1000".
-                lblStatus.Text = "Getting the Existing Sector Data from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName & "   (" & (Hex(dataBlockRetryCount).Trim.PadLeft(4, "0"c)) & ")"
+                lblStatus.Text = "Getting the Existing Sector Data from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName & "   (" & (Hex(readAddress).Trim.PadLeft(4, "0"c)) & ")"
                 m_PresentState = STATE_MACHINE.READ_DATA_STATE
 
             Case STATE_MACHINE.READ_DATA_STATE      'Read data to memory start
                 'Short Reads
                 tmrStateMachine.Interval = 1
-                lblStatus.Text = "Getting the Existing Sector Data from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName & "   (" & (Hex(dataBlockRetryCount).Trim.PadLeft(4, "0"c)) & ")"
+                lblStatus.Text = "Getting the Existing Sector Data from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName & "   (" & (Hex(readAddress).Trim.PadLeft(4, "0"c)) & ")"
 
                 ' Zero means the first block of this read, so the bars are set up only then. The
                 ' total bar counts characters and the section bar counts words, half as many.
-                If (dataBlockRetryCount = 0) Then          'We have not yet started this task, initialized 
-                    dataBlockRetryCount = 0
+                If (readAddress = 0) Then          'We have not yet started this task, initialized 
+                    readAddress = 0
                     pbSendDataTotal.Minimum = 0
                     pbSendDataTotal.Maximum = m_EngineSerialPortAccess.m_maxCharAddress         'Was: TOTAL_SECTOR_COUNT * SECTOR_SIZE
                     pbSendData.Minimum = 0
@@ -415,30 +415,30 @@ Partial Public Class frmSendingMfgDataToEngine
 
                 Try
                     Me.Cursor = Cursors.WaitCursor
-                    m_EngineSerialPortAccess.ReadDataBlock(dataBlockRetryCount, BLOCK_SIZE)      'Read in a single block of data
+                    m_EngineSerialPortAccess.ReadDataBlock(readAddress, BLOCK_SIZE)      'Read in a single block of data
 
-                    ' dataBlockRetryCount is a word offset. Reading stops at m_maxCharAddress \ 2,
+                    ' readAddress is a word offset. Reading stops at m_maxCharAddress \ 2,
                     ' while the total bar's maximum is m_maxCharAddress. The read phase therefore
                     ' ends with the total bar at half, for example 32768 of 65536 = 50%, and the
                     ' writes add to it from there.
-                    dataBlockRetryCount += BLOCK_SIZE    'Get ready for next block of data
+                    readAddress += BLOCK_SIZE    'Get ready for next block of data
 
                     'Update values for new data
-                    pbSendDataTotal.Value = dataBlockRetryCount
+                    pbSendDataTotal.Value = readAddress
                     ' Masking to the low 16 bits keeps the value within 0 to 65535.
-                    pbSendData.Value = dataBlockRetryCount And &HFFFF
-                    lblProgress.Text = CInt((dataBlockRetryCount - pbSendDataTotal.Minimum) / (pbSendDataTotal.Maximum - pbSendDataTotal.Minimum) * 100).ToString & "% Complete"
+                    pbSendData.Value = readAddress And &HFFFF
+                    lblProgress.Text = CInt((readAddress - pbSendDataTotal.Minimum) / (pbSendDataTotal.Maximum - pbSendDataTotal.Minimum) * 100).ToString & "% Complete"
 
                     'Check for Done (words)
-                    If (dataBlockRetryCount >= m_EngineSerialPortAccess.m_maxCharAddress \ 2) Then      'Was:  TOTAL_SECTOR_COUNT * (SECTOR_SIZE / 2) Then
+                    If (readAddress >= m_EngineSerialPortAccess.m_maxCharAddress \ 2) Then      'Was:  TOTAL_SECTOR_COUNT * (SECTOR_SIZE / 2) Then
                         ' The offset returns to 0 so that a later READ_DATA_STATE sets up the
                         ' progress bars again, since the setup only runs when it is 0.
-                        dataBlockRetryCount = 0                                     'START IT UP AT 0
+                        readAddress = 0                                     'START IT UP AT 0
                         m_PresentState = STATE_MACHINE.MERGE_NEW_MFG_DATA_STATE     'We are done, lets merge data
                     Else                                                            'Need to expand reading process
-                        'Check for Final Chunk after we set dataBlockRetryCount
+                        'Check for Final Chunk after we set readAddress
                         'note we have not added to it yet...just an offset value
-                        If (dataBlockRetryCount + BLOCK_SIZE) > (m_EngineSerialPortAccess.m_maxCharAddress \ 2) Then 'Was: TOTAL_SECTOR_COUNT * (SECTOR_SIZE / 2) Then
+                        If (readAddress + BLOCK_SIZE) > (m_EngineSerialPortAccess.m_maxCharAddress \ 2) Then 'Was: TOTAL_SECTOR_COUNT * (SECTOR_SIZE / 2) Then
                             ' Once a full block would pass the end address, the rest is read in
                             ' FINAL_READ_DATA_STATE with a shorter length.
                             m_PresentState = STATE_MACHINE.FINAL_READ_DATA_STATE   'This is the LAST BLOCK SIZE
@@ -459,23 +459,23 @@ Partial Public Class frmSendingMfgDataToEngine
 
                 'Final Read to finish data
                 tmrStateMachine.Interval = 1
-                lblStatus.Text = "Getting the Existing Sector Data from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName & "   (" & (Hex(dataBlockRetryCount).Trim.PadLeft(4, "0"c)) & ")"
+                lblStatus.Text = "Getting the Existing Sector Data from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName & "   (" & (Hex(readAddress).Trim.PadLeft(4, "0"c)) & ")"
 
                 ' The final read covers every remaining word including the end address itself,
                 ' hence the +1. With m_maxCharAddress \ 2 = 32768 and an offset of 32700,
-                ' block1Size is 69 and the read spans 32700 through 32768.
-                block1Size = ((m_EngineSerialPortAccess.m_maxCharAddress \ 2) - dataBlockRetryCount) + 1
+                ' finalBlockSize is 69 and the read spans 32700 through 32768.
+                finalBlockSize = ((m_EngineSerialPortAccess.m_maxCharAddress \ 2) - readAddress) + 1
                 Try
                     Me.Cursor = Cursors.WaitCursor
-                    m_EngineSerialPortAccess.ReadDataBlock(dataBlockRetryCount, block1Size)
-                    ' Advancing by block1Size - 1 leaves the offset exactly on the end address. In
+                    m_EngineSerialPortAccess.ReadDataBlock(readAddress, finalBlockSize)
+                    ' Advancing by finalBlockSize - 1 leaves the offset exactly on the end address. In
                     ' the example above it goes from 32700 to 32768.
-                    dataBlockRetryCount += (block1Size - 1)
+                    readAddress += (finalBlockSize - 1)
 
                     'Update values for new data
-                    pbSendDataTotal.Value = dataBlockRetryCount
-                    pbSendData.Value = dataBlockRetryCount And &HFFFF
-                    lblProgress.Text = CInt((dataBlockRetryCount - pbSendDataTotal.Minimum) / (pbSendDataTotal.Maximum - pbSendDataTotal.Minimum) * 100).ToString & "% Complete"
+                    pbSendDataTotal.Value = readAddress
+                    pbSendData.Value = readAddress And &HFFFF
+                    lblProgress.Text = CInt((readAddress - pbSendDataTotal.Minimum) / (pbSendDataTotal.Maximum - pbSendDataTotal.Minimum) * 100).ToString & "% Complete"
 
                     m_errorMsg = ""
                     m_stateRetryCount = RETRY_COUNT
@@ -532,7 +532,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 m_stateRetryCount = RETRY_COUNT
                 ' Each sector starts with 3 rounds of retries;
                 ' COMPLETE_ERASE_AND_WRITE_SECTOR_STATE resets this for the next sector.
-                retryMaxCount = 3
+                sectorRetriesLeft = 3
                 m_PresentState = STATE_MACHINE.ERASE_SECTOR_STATE
 
             Case STATE_MACHINE.ERASE_SECTOR_STATE  'Erase and verify if needed sector (First Pass)
@@ -642,18 +642,18 @@ Partial Public Class frmSendingMfgDataToEngine
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
                     m_stateRetryCount -= 1
                     ' Response failures escalate in rounds of 3 tries. Once a round is used up,
-                    ' retryMaxCount drops from 3 to 2 and the tick interval becomes 150; the next
+                    ' sectorRetriesLeft drops from 3 to 2 and the tick interval becomes 150; the next
                     ' round drops it to 1 with an interval of 250; the third round goes to
                     ' ErrorBox. That allows up to 9 failed checks per sector, and each round
                     ' starts again from the erase.
                     If (m_stateRetryCount <= 0) Then
-                        retryMaxCount -= 1
-                        If (retryMaxCount = 0) Then
+                        sectorRetriesLeft -= 1
+                        If (sectorRetriesLeft = 0) Then
                             ErrorBox(m_errorMsg, True)
                         Else
                             m_errorMsg = ""
                             m_stateRetryCount = RETRY_COUNT
-                            If (retryMaxCount > 1) Then
+                            If (sectorRetriesLeft > 1) Then
                                 ' The slower interval stretches the gap between the blocks sent in
                                 ' WRITE_SECTOR_DATA_STATE, one block per tick. VERIFY_SECTOR_STATE
                                 ' sets it back to 1.
@@ -687,12 +687,12 @@ Partial Public Class frmSendingMfgDataToEngine
                 Catch ex As Exception
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
                     m_stateRetryCount -= 1
-                    ' Verify failures use the same retryMaxCount as response failures for this
+                    ' Verify failures use the same sectorRetriesLeft as response failures for this
                     ' sector, so failures of either kind together end the sector. Unlike response
                     ' failures, they restart the erase at whatever tick rate is current.
                     If (m_stateRetryCount <= 0) Then
-                        retryMaxCount -= 1
-                        If (retryMaxCount = 0) Then
+                        sectorRetriesLeft -= 1
+                        If (sectorRetriesLeft = 0) Then
                             ErrorBox(m_errorMsg, True)
                         Else
                             m_errorMsg = ""
@@ -708,7 +708,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 If (sectorNumber > lastSectorNumber) Then   'Finished with last sector
                     m_PresentState = STATE_MACHINE.SET_NORMAL_PROGRAMMING_MODE_STATE       'Put Engine back into normal programming mode
                 Else                            'Erase the rest of the sectors (start next)
-                    retryMaxCount = 3
+                    sectorRetriesLeft = 3
                     m_PresentState = STATE_MACHINE.ERASE_SECTOR_STATE
                 End If
 

@@ -176,76 +176,76 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
     Private Sub MergeMfgData()
 
-        Dim ByteVal As Byte
+        Dim charCode As Byte
         Dim arData() As Byte
         Const MFG_BUFFER_SIZE = 20000
         Dim iBufferPointer As Integer
         Dim iDataPointer As Integer
-        Dim strTemp As String
-        Dim strTemp1 As String
-        Dim TemporaryNibble As Byte
+        Dim mfgRecord As String
+        Dim fieldBlock As String
+        Dim nibble As Byte
 
         Try
             ' Fixed layout: cab, road name and engine name (32 each), dealer block (32), YYMMDD
             ' (6), DSP, PCB and sound filenames (32 each), customer block (32), 262 characters in
             ' all. PadLeft never shortens text, so a field longer than 32 characters shifts every
             ' field after it.
-            strTemp = txtEngineCabNumber.Text.PadLeft(32, " "c)
-            strTemp += txtEngineRoadName.Text.PadLeft(32, " "c)
-            strTemp += txtEngineName.Text.PadLeft(32, " "c)
-            strTemp1 = My.Settings.DealerNumber.PadLeft(6, " "c)
+            mfgRecord = txtEngineCabNumber.Text.PadLeft(32, " "c)
+            mfgRecord += txtEngineRoadName.Text.PadLeft(32, " "c)
+            mfgRecord += txtEngineName.Text.PadLeft(32, " "c)
+            fieldBlock = My.Settings.DealerNumber.PadLeft(6, " "c)
             ' Characters 3 and 4 of the year give two digits, so 2024 becomes "24".
-            strTemp1 += Mid(Now.Year.ToString, 3, 2).PadLeft(2, "0"c)
-            strTemp1 += Now.Month.ToString().PadLeft(2, "0"c)
-            strTemp1 += Now.Day.ToString().PadLeft(2, "0"c)
-            strTemp1 += txtMELMEZAProductNumber.Text.PadLeft(7, "0"c)
+            fieldBlock += Mid(Now.Year.ToString, 3, 2).PadLeft(2, "0"c)
+            fieldBlock += Now.Month.ToString().PadLeft(2, "0"c)
+            fieldBlock += Now.Day.ToString().PadLeft(2, "0"c)
+            fieldBlock += txtMELMEZAProductNumber.Text.PadLeft(7, "0"c)
             ' This is the next serial number, last plus one. WriteMfgData stores it only after the
             ' log write, so it must run after this merge to keep the same number. An empty setting
             ' gives Val 0, so the first serial is 1.
-            strTemp1 += Str(Val(My.Settings.LastSerialNumber.Trim()) + 1).Trim()
+            fieldBlock += Str(Val(My.Settings.LastSerialNumber.Trim()) + 1).Trim()
             ' Dealer number (6), date (6) and product number (7) take 19 characters. The serial
             ' follows, and the block is padded on the left to 32.
-            strTemp += strTemp1.PadLeft(32, " "c)
-            strTemp += Mid(Now.Year.ToString, 3, 2).PadLeft(2, "0"c)
-            strTemp += Now.Month.ToString().PadLeft(2, "0"c)
-            strTemp += Now.Day.ToString().PadLeft(2, "0"c)
-            strTemp += txtDSPFilename.Text.PadLeft(32, " "c)
-            strTemp += txtPCBRevData.Text.PadLeft(32, " "c)
-            strTemp += txtSoundFilename.Text.PadLeft(32, " "c)
+            mfgRecord += fieldBlock.PadLeft(32, " "c)
+            mfgRecord += Mid(Now.Year.ToString, 3, 2).PadLeft(2, "0"c)
+            mfgRecord += Now.Month.ToString().PadLeft(2, "0"c)
+            mfgRecord += Now.Day.ToString().PadLeft(2, "0"c)
+            mfgRecord += txtDSPFilename.Text.PadLeft(32, " "c)
+            mfgRecord += txtPCBRevData.Text.PadLeft(32, " "c)
+            mfgRecord += txtSoundFilename.Text.PadLeft(32, " "c)
 
-            strTemp1 = txtMELMEZAProductNumber.Text.PadLeft(7, "0"c)
-            strTemp1 += txtPhoneNumber.Text.PadLeft(10, "0"c)
+            fieldBlock = txtMELMEZAProductNumber.Text.PadLeft(7, "0"c)
+            fieldBlock += txtPhoneNumber.Text.PadLeft(10, "0"c)
             ' Padding to 32 before taking 15 characters keeps Substring from throwing on short
             ' names. With the 7-digit product number and 10-digit phone, the block is exactly 32
             ' characters.
-            strTemp1 += txtCustomerName.Text.Trim.PadRight(32).Substring(0, 15)
-            strTemp += strTemp1.PadLeft(32, " "c)
+            fieldBlock += txtCustomerName.Text.Trim.PadRight(32).Substring(0, 15)
+            mfgRecord += fieldBlock.PadLeft(32, " "c)
 
             ReDim arData(MFG_BUFFER_SIZE)
             Dim strbuf As String = Nothing
 
-            TemporaryNibble = 0
+            nibble = 0
             ' Each character becomes two hex digits, so the 262 characters (see below) fill
             ' m_dataCharSet from 15268 through 15791.
             iDataPointer = 15268
             ' A character above code 255 cannot fit in a Byte. Convert.ToByte then throws, and
             ' this surfaces as the ApplicationException below.
-            For iBufferPointer = 0 To strTemp.Length - 1
+            For iBufferPointer = 0 To mfgRecord.Length - 1
 
                 ' Get the character from the ascii string into a byte \
-                ByteVal = Convert.ToByte(Val("&H" + Hex(AscW(strTemp.Chars(iBufferPointer))).Trim))
+                charCode = Convert.ToByte(Val("&H" + Hex(AscW(mfgRecord.Chars(iBufferPointer))).Trim))
 
 
-                TemporaryNibble = ByteVal And CType(&HF0, Byte)
-                TemporaryNibble = TemporaryNibble >> 4
+                nibble = charCode And CType(&HF0, Byte)
+                nibble = nibble >> 4
 
                 ' Nibbles 0 to 9 map to '0' to '9', and 10 to 15 map to 'A' to 'F'. For example,
                 ' code &H3A is stored as the bytes '3' and 'A'.
-                m_MELMEZASoundFileAccess.m_dataCharSet(iDataPointer) = CType(IIf(TemporaryNibble >= 10, TemporaryNibble + Asc("A") - 10, TemporaryNibble + Asc("0")), Byte)
+                m_MELMEZASoundFileAccess.m_dataCharSet(iDataPointer) = CType(IIf(nibble >= 10, nibble + Asc("A") - 10, nibble + Asc("0")), Byte)
                 iDataPointer = iDataPointer + 1
 
-                TemporaryNibble = ByteVal And CType(&HF, Byte)
-                m_MELMEZASoundFileAccess.m_dataCharSet(iDataPointer) = CType(IIf(TemporaryNibble >= 10, TemporaryNibble + Asc("A") - 10, TemporaryNibble + Asc("0")), Byte)
+                nibble = charCode And CType(&HF, Byte)
+                m_MELMEZASoundFileAccess.m_dataCharSet(iDataPointer) = CType(IIf(nibble >= 10, nibble + Asc("A") - 10, nibble + Asc("0")), Byte)
                 iDataPointer = iDataPointer + 1
 
             Next

@@ -12,16 +12,16 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
         ' These Static locals keep their values from tick to tick for as long as this form
         ' instance exists. Only some of them are reset, by PREP_FOR_GET_PORTS_STATE or
         ' PREP_FOR_ERASE_AND_WRITE_SECTOR_STATE. portIndex starts at -1 to mean no port has been
-        ' tried yet. loadTimer counts the whole-sector erase-and-write attempts left for the
+        ' tried yet. sectorAttemptsLeft counts the whole-sector erase-and-write attempts left for the
         ' current sector.
         Static sectorCharIndex As Integer = 0
-        Static bytesWritten As Integer = 0
+        Static sectorCharEnd As Integer = 0
         Static portIndex As Integer = -1
-        Static loadTimer As Integer = 3
+        Static sectorAttemptsLeft As Integer = 3
         Static sectorIndex As Integer = 0
         Static numberOfSectors As Integer = 0
         Static blockCounter As Integer = 0
-        Static passwordSentCount As Integer = 0
+        Static dotCount As Integer = 0
         Static paramBlockIndex As Integer = 0
 
         ' The timer is switched off for the whole tick because the serial calls below can block,
@@ -100,7 +100,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                 ' These counters are Static, so each new pass starts the sector write positions
                 ' from 0 again.
                 sectorCharIndex = 0
-                bytesWritten = 0
+                sectorCharEnd = 0
 
                 ' Cleared so no address from an earlier pass is left in it.
                 m_engineAddress = Nothing
@@ -117,7 +117,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                 lblMELMEZAProductNumber.Text = txtMELMEZAProductNumber.Text
 
                 ' Reset the TIU search counter.
-                passwordSentCount = 0
+                dotCount = 0
 
                 ' Get the COM ports numbers
                 m_PresentState = STATE_MACHINE.GET_PORTS_STATE
@@ -149,16 +149,16 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
             Case STATE_MACHINE.OPEN_PORT_STATE
 
-                Dim mySerialPort As String
+                Dim portName As String
 
                 ' Set up the serial ports and open the one with the TIU
                 ' Either the port # is in the settings files as a Static COM port or we are searching
                 ' If more than one TIU is on the computer then search all ports until
                 ' the current TIU has not been found
                 If My.Settings.ComPort = "Auto" Then
-                    mySerialPort = My.Computer.Ports.SerialPortNames.Item(portIndex)
+                    portName = My.Computer.Ports.SerialPortNames.Item(portIndex)
                 Else
-                    mySerialPort = My.Settings.ComPort
+                    portName = My.Settings.ComPort
                 End If
 
                 Try
@@ -169,7 +169,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                     ' Set up the new serial port values
 
-                    m_EngineSerialPortAccess.m_comPort.PortName = mySerialPort
+                    m_EngineSerialPortAccess.m_comPort.PortName = portName
                     ' The TIU is only looked for at 57600 baud; no other rate is tried.
                     m_EngineSerialPortAccess.m_comPort.BaudRate = 57600
 
@@ -179,7 +179,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     m_PresentState = STATE_MACHINE.SEARCH_FOR_TIU_STATE
                 Catch ex As Exception
                     ' OK goes on to the next port in the list; Cancel ends the whole run.
-                    If MsgBox("WARNING: Unable to search for TIU on " & mySerialPort & vbCrLf &
+                    If MsgBox("WARNING: Unable to search for TIU on " & portName & vbCrLf &
                               ex.Message & vbCrLf & vbCrLf &
                               "Another running program may be using this port.",
                               MsgBoxStyle.Exclamation + MsgBoxStyle.OkCancel + MsgBoxStyle.DefaultButton1) = MsgBoxResult.Ok Then
@@ -191,17 +191,17 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
             Case STATE_MACHINE.SEARCH_FOR_TIU_STATE
                 ' Find the TIU looking forit on EVERY combination of COM port, locking at 57600 Baud, Pin states.
                 ' Look for the acknowledge from the Y1 command
-                lblStatus.Text = "Searching for TIU on " & m_EngineSerialPortAccess.m_comPort.PortName & " ".PadRight(passwordSentCount, "."c)
+                lblStatus.Text = "Searching for TIU on " & m_EngineSerialPortAccess.m_comPort.PortName & " ".PadRight(dotCount, "."c)
 
-                passwordSentCount = passwordSentCount + 1
+                dotCount = dotCount + 1
 
                 ' The count covers every attempt in this search across all ports. After 51
                 ' attempts the user is warned and the count starts again from 0, but the search
                 ' itself keeps going.
-                If passwordSentCount > 50 Then
+                If dotCount > 50 Then
                     MsgBox("WARNING: The program is having a hard time finding a TIU connected." & vbCrLf &
                            "Confirm that all the connections are correct and cycle power on the TIU.", MsgBoxStyle.Exclamation)
-                    passwordSentCount = 0
+                    dotCount = 0
                 End If
 
                 ' Newer status lines are inserted at the top of the list. The tick runs on the UI
@@ -936,7 +936,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                 ' Set the number of sectors for the type of engine and file so
                 ' don't erase more sectors then the File Memory size
 
-                numberOfSectors = CInt(IIf(m_EngineSerialPortAccess.m_engineMemorySize = "1 MB", m_EngineSerialPortAccess.m_numOfSectorsIn1MB, m_EngineSerialPortAccess.m_numOfSectorsIn2MB))
+                numberOfSectors = CInt(IIf(m_EngineSerialPortAccess.m_engineMemorySize = "1 MB", m_EngineSerialPortAccess.m_lastSectorIn1MB, m_EngineSerialPortAccess.m_lastSectorIn2MB))
                 sectorIndex = 0
 
                 pbSendDataTotal.Minimum = 0
@@ -947,9 +947,9 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                 m_errorMsg = ""
                 m_stateRetryCount = RETRY_COUNT
-                ' loadTimer is the number of erase-and-write attempts a sector gets when its reply
+                ' sectorAttemptsLeft is the number of erase-and-write attempts a sector gets when its reply
                 ' check or verify keeps failing.
-                loadTimer = 3
+                sectorAttemptsLeft = 3
                 m_PresentState = STATE_MACHINE.ERASE_SECTOR_STATE
 
             Case STATE_MACHINE.ERASE_SECTOR_STATE
@@ -996,17 +996,17 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     Dim statusReturn As String
 
                     ' Sends the write sector command to the SCS Engine
-                    statusReturn = m_EngineSerialPortAccess.SendWriteSectorCommand(sectorIndex, m_MELMEZASoundFileAccess.m_dataCharSet, sectorCharIndex, bytesWritten)
+                    statusReturn = m_EngineSerialPortAccess.SendWriteSectorCommand(sectorIndex, m_MELMEZASoundFileAccess.m_dataCharSet, sectorCharIndex, sectorCharEnd)
 
-                    ' After a "Success" or "Skipped" reply, bytesWritten is advanced by
+                    ' After a "Success" or "Skipped" reply, sectorCharEnd is advanced by
                     ' sectorCharIndex and is used from then on as the end index for this sector.
                     ' The block writes stop at it, and pbSendData runs from sectorCharIndex to it.
                     ' Any other reply leaves the state unchanged, so the command is sent again on
                     ' the next tick without counting as a failure.
                     If statusReturn = "Success" Then
-                        bytesWritten = bytesWritten + sectorCharIndex
+                        sectorCharEnd = sectorCharEnd + sectorCharIndex
                         pbSendData.Minimum = sectorCharIndex
-                        pbSendData.Maximum = bytesWritten
+                        pbSendData.Maximum = sectorCharEnd
 
                         m_errorMsg = ""
                         m_stateRetryCount = RETRY_COUNT
@@ -1015,11 +1015,11 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     ElseIf statusReturn = "Skipped" Then
                         ' "Skipped" sends no data and has no verify. sectorCharIndex jumps
                         ' straight to the sector's end, and the sector is counted as done.
-                        bytesWritten = bytesWritten + sectorCharIndex
+                        sectorCharEnd = sectorCharEnd + sectorCharIndex
 
                         pbSendData.Minimum = sectorCharIndex
-                        pbSendData.Maximum = bytesWritten
-                        sectorCharIndex = bytesWritten
+                        pbSendData.Maximum = sectorCharEnd
+                        sectorCharIndex = sectorCharEnd
 
                         pbSendDataTotal.Value = sectorCharIndex
                         pbSendData.Value = sectorCharIndex
@@ -1070,9 +1070,9 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                 lblProgress.Text = Convert.ToString(CInt(((sectorCharIndex - pbSendDataTotal.Minimum) / (pbSendDataTotal.Maximum - pbSendDataTotal.Minimum)) * 100)) & "% Complete"
 
-                ' The last block can run past bytesWritten when the sector length is not a whole
+                ' The last block can run past sectorCharEnd when the sector length is not a whole
                 ' number of blocks, so the test is >= rather than =.
-                If sectorCharIndex >= bytesWritten Then
+                If sectorCharIndex >= sectorCharEnd Then
                     m_errorMsg = ""
                     m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.CHECK_WRITE_SECTOR_RESPONSE_STATE
@@ -1100,24 +1100,24 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     Me.UseWaitCursor = False
 
                     ' Each failed reply check uses one of the three retries of the check alone;
-                    ' the next tick reads the reply again. When those run out, one loadTimer
+                    ' the next tick reads the reply again. When those run out, one sectorAttemptsLeft
                     ' attempt is used. With attempts left, the sector is erased and written again
-                    ' at a slower tick: 150 ms while loadTimer is 2 and 250 ms when it is 1. When
-                    ' loadTimer reaches 0, ErrorBox is called. This catch adds nothing to
+                    ' at a slower tick: 150 ms while sectorAttemptsLeft is 2 and 250 ms when it is 1. When
+                    ' sectorAttemptsLeft reaches 0, ErrorBox is called. This catch adds nothing to
                     ' m_errorMsg.
                     m_stateRetryCount -= 1
                     If m_stateRetryCount <= 0 Then
 
-                        loadTimer -= 1
+                        sectorAttemptsLeft -= 1
 
-                        If loadTimer = 0 Then
+                        If sectorAttemptsLeft = 0 Then
                             ErrorBox(m_errorMsg, True)
                         Else
                             m_errorMsg = ""
                             m_stateRetryCount = RETRY_COUNT
 
                             'Slow down on the programming
-                            If loadTimer > 1 Then
+                            If sectorAttemptsLeft > 1 Then
                                 tmrStateMachine.Interval = 150
                                 lblRetryRate.Text = "Retrying sector " & sectorIndex.ToString & " of " & numberOfSectors.ToString & " at slower rate."
                             Else
@@ -1156,15 +1156,15 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                 Catch ex As Exception
 
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
-                    ' A failed verify shares the same loadTimer budget as the reply check. The
+                    ' A failed verify shares the same sectorAttemptsLeft budget as the reply check. The
                     ' sector is then erased and written again at the 1 ms interval set above,
                     ' without slowing down.
                     m_stateRetryCount -= 1
 
                     If m_stateRetryCount <= 0 Then
-                        loadTimer -= 1
+                        sectorAttemptsLeft -= 1
 
-                        If loadTimer = 0 Then
+                        If sectorAttemptsLeft = 0 Then
                             ErrorBox(m_errorMsg, True)
                         Else
                             m_errorMsg = ""
@@ -1190,14 +1190,14 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                         m_PresentState = STATE_MACHINE.SET_NORMAL_PROGRAMMING_MODE_STATE
                     End If
                 Else
-                    ' Each new sector starts with a full loadTimer budget of 3.
-                    loadTimer = 3
+                    ' Each new sector starts with a full sectorAttemptsLeft budget of 3.
+                    sectorAttemptsLeft = 3
                     'Go back for more data
                     m_PresentState = STATE_MACHINE.ERASE_SECTOR_STATE
                 End If
 
             Case STATE_MACHINE.WRITE_HO_EE_PARAM_STATE
-                Dim cmd As String
+                Dim paramChars As String
 
                 ' Chnage the EE Param locations in 3/5v/std to the HO locations
                 tmrStateMachine.Interval = 1
@@ -1222,10 +1222,10 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     End If
 
                     ' Get the high data byte and the low data byte
-                    cmd = Chr(m_MELMEZASoundFileAccess.m_dataCharSet(paramBlockAddr + ((paramBlockIndex And &H7F) * 2))) & _
+                    paramChars = Chr(m_MELMEZASoundFileAccess.m_dataCharSet(paramBlockAddr + ((paramBlockIndex And &H7F) * 2))) & _
                           Chr(m_MELMEZASoundFileAccess.m_dataCharSet(paramBlockAddr + ((paramBlockIndex And &H7F) * 2) + 1))
 
-                    m_EngineSerialPortAccess.WriteHOEngineEEParameters(paramBlockIndex, cmd)
+                    m_EngineSerialPortAccess.WriteHOEngineEEParameters(paramBlockIndex, paramChars)
 
                     pbSendData.Value = paramBlockIndex
                     ' paramBlockIndex advances only after a successful write, so a failed write

@@ -68,25 +68,25 @@ Public Class mdiLoaderParent
         'the user.  Only a few milliseconds
         '***********************************************************************************
         '
-        Dim sz2 As Size                                         'a temporary filler
+        Dim stripSize As Size                                         'a temporary filler
         '******* Do the Engine / System toolstrip
-        sz2 = EngineSystemToolStrip.Size
+        stripSize = EngineSystemToolStrip.Size
         ' The net size is unchanged. For example, 976x39 goes to 977x40 and back to 976x39, but
         ' each assignment forces a new layout with the new ImageScalingSize.
-        sz2.Width = sz2.Width + 1
-        sz2.Height = sz2.Height + 1
-        EngineSystemToolStrip.Size = sz2
-        sz2.Width = sz2.Width - 1
-        sz2.Height = sz2.Height - 1
-        EngineSystemToolStrip.Size = sz2
+        stripSize.Width = stripSize.Width + 1
+        stripSize.Height = stripSize.Height + 1
+        EngineSystemToolStrip.Size = stripSize
+        stripSize.Width = stripSize.Width - 1
+        stripSize.Height = stripSize.Height - 1
+        EngineSystemToolStrip.Size = stripSize
         '************ Now do the dealer tool strip
-        sz2 = DealerToolStrip.Size
-        sz2.Width = sz2.Width + 1
-        sz2.Height = sz2.Height + 1
-        DealerToolStrip.Size = sz2
-        sz2.Width = sz2.Width - 1
-        sz2.Height = sz2.Height - 1
-        DealerToolStrip.Size = sz2
+        stripSize = DealerToolStrip.Size
+        stripSize.Width = stripSize.Width + 1
+        stripSize.Height = stripSize.Height + 1
+        DealerToolStrip.Size = stripSize
+        stripSize.Width = stripSize.Width - 1
+        stripSize.Height = stripSize.Height - 1
+        DealerToolStrip.Size = stripSize
 
         '******************************************************************
         '******************************************************************
@@ -365,8 +365,8 @@ Public Class mdiLoaderParent
 
         Dim itm As ToolStripItem, idx As Integer
         Dim s As String
-        Dim il As ImageList
-        Dim mysp As IO.Ports.SerialPort
+        Dim iconList As ImageList
+        Dim probePort As IO.Ports.SerialPort
         Dim sz, sz16 As Size
 
         'Be sure an auto search is always the first entry in the drop down
@@ -378,9 +378,9 @@ Public Class mdiLoaderParent
         ' Only an exact 16x16 setting picks the small list. Any other stored size falls back to
         ' the 32x32 list.
         If sz = sz16 Then                               'set the image list to clone
-            il = Icon16x16ImageList                     ' then sixes list to the 32x32
+            iconList = Icon16x16ImageList                     ' then sixes list to the 32x32
         Else
-            il = Icon32x32ImageList
+            iconList = Icon32x32ImageList
         End If
 
         ' The first item is read into itm before the list is cleared, and then added back. That
@@ -390,11 +390,11 @@ Public Class mdiLoaderParent
         'we only mess with the image.
         itm.ImageScaling = ToolStripItemImageScaling.None
         itm.Tag = "Auto"                                'item used to determine search capability
-        itm.Image = il.Images(12)                       'take the search for tiu from the search stuff
+        itm.Image = iconList.Images(12)                       'take the search for tiu from the search stuff
         If My.Settings.ComPort = itm.Tag.ToString() Then
             ' Index 11 is the "checked.ico" entry in both lists. It replaces the search icon when
             ' "Auto" is the stored port.
-            itm.Image = il.Images(11)                   'set the check mark if selected.
+            itm.Image = iconList.Images(11)                   'set the check mark if selected.
         End If
         mnSerialPort.DropDownItems.Add(itm)             'add this autoport item
         mnSerialPort.DropDownItems.Add(New ToolStripSeparator())        ' and add a separator line
@@ -411,16 +411,16 @@ Public Class mdiLoaderParent
             For idx = 0 To SerialPorts.Length - 1
                 s = SerialPorts(idx)
                 '------- test the serial port to be sure we can open it
-                mysp = New IO.Ports.SerialPort
+                probePort = New IO.Ports.SerialPort
                 itm = New ToolStripMenuItem("Use " & s & " for TIU")
                 itm.DoubleClickEnabled = True
                 ' Opening and closing the port at once is the availability test. A port that
                 ' throws, for example one held by another program, stays in the list but is marked
                 ' unavailable and disabled.
                 Try
-                    mysp.PortName = s
-                    mysp.Open()
-                    mysp.Close()
+                    probePort.PortName = s
+                    probePort.Open()
+                    probePort.Close()
                 Catch ex As Exception
                     itm.Text &= " - unavailable"
                     itm.Enabled = False
@@ -428,7 +428,7 @@ Public Class mdiLoaderParent
                 itm.ImageScaling = ToolStripItemImageScaling.None
                 itm.Tag = s                             'keep the name of the port for later
                 If My.Settings.ComPort = itm.Tag.ToString() Then
-                    itm.Image = il.Images(11)           'set the check mark if selected.
+                    itm.Image = iconList.Images(11)           'set the check mark if selected.
                 End If
                 mnSerialPort.DropDownItems.Add(itm)     'and add this item  readd it with default names
             Next
@@ -443,7 +443,7 @@ Public Class mdiLoaderParent
         itm.ImageScaling = ToolStripItemImageScaling.None
         itm.Tag = "CommWindow"
         itm.Visible = False
-        itm.Image = il.Images(13)
+        itm.Image = iconList.Images(13)
         ' "Auto" is the same string as the Tag of the auto-search item and the fallback value set
         ' in Load.
         If My.Settings.ComPort = "Auto" Then
@@ -615,17 +615,17 @@ Public Class mdiLoaderParent
             Call EnableDealerChoices(True)                      'enable all dealer choices, even without an engine
         End If
 
-        Dim s() As String
+        Dim portNames() As String
         ' With no serial ports the bounds are 0 To -1, which gives an empty array. BinarySearch
         ' then returns a negative value, so ComPort is reset to "Auto".
-        ReDim s(0 To My.Computer.Ports.SerialPortNames.Count - 1)
-        My.Computer.Ports.SerialPortNames.CopyTo(s, 0)
+        ReDim portNames(0 To My.Computer.Ports.SerialPortNames.Count - 1)
+        My.Computer.Ports.SerialPortNames.CopyTo(portNames, 0)
         ' BinarySearch needs a sorted array and the same comparer. Sorting with the default
         ' comparer here keeps the two consistent.
-        Array.Sort(s)
+        Array.Sort(portNames)
         ' A port saved in an earlier session that no longer exists is dropped, so the menu never
         ' shows a check mark on a missing port.
-        If Array.BinarySearch(s, My.Settings.ComPort) < 0 Then
+        If Array.BinarySearch(portNames, My.Settings.ComPort) < 0 Then
             My.Settings.ComPort = "Auto"                        ' Back to Auto if not found
         End If
 
