@@ -39,7 +39,7 @@ Public Class class_MELMEZASoundFile
         m_fileTrolley = (fileData(&H22I) And 4) <> 0
 
         Dim addr As Integer = 0
-        Dim j As Integer = 0
+        Dim j As Integer
         Dim nibble As Byte
         For j = 0 To fileData.Length - 1
             nibble = CByte((CInt(fileData(j)) And &HF0I) >> 4)

@@ -6,8 +6,6 @@ Public Class dlgDealerLogin
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
 
-        Dim foundFile As String = Nothing
-
         ' This compares text, not numbers: empty or "919999" fails, "930000" passes.
         If mtxtLoginNumber.Text.Trim < "920000" Then
             MsgBox("Invalid Dealer Number.", MsgBoxStyle.Exclamation)
@@ -53,9 +51,8 @@ Public Class dlgDealerLogin
                     'Getting Here means the file does exist.
                     'Read the Dealer Files First Log File Entry To Check This Dealer's Info
                     Dim lastLineFields As String() = Nothing
-                    Dim tabData As String = ControlChars.Tab
                     Using logReader As New Microsoft.VisualBasic.FileIO.TextFieldParser(dlrLogFile)
-                        logReader.SetDelimiters(New String() {tabData})
+                        logReader.SetDelimiters(New String() {ControlChars.Tab})
                         ' Only the fields of the last line are kept.
                         While Not logReader.EndOfData
                             lastLineFields = logReader.ReadFields()

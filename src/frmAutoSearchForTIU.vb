@@ -15,8 +15,6 @@ Public Class frmAutoSearchForTIU
         COMPLETE_STATE
         CANCEL_STATE
     End Enum
-    Dim m_engineAddress As String = Nothing
-    Dim m_engineAddressDisplay As String = Nothing
 
     Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
         Me.Close()

@@ -47,7 +47,6 @@ Public Class frmCommunicationWindow
 
 #Region "State Machine Module Called from Timer"
     Private Sub tmrStateMachine_Tick(sender As System.Object, e As System.EventArgs) Handles tmrStateMachine.Tick
-        Static I As Integer = -1
 
         ' The timer is stopped for the whole tick because ErrorBox shows a modal MsgBox, which
         ' keeps pumping messages; a running timer would fire again underneath it and re-enter this
@@ -56,8 +55,7 @@ Public Class frmCommunicationWindow
 
         Select Case m_PresentState
             Case STATE_MACHINE.OPEN_PORT_STATE
-                Dim PortName As String = My.Settings.ComPort
-                SerialPortAccess.PortName = PortName 'Set Serial Port Parameters as Current Parameters.
+                SerialPortAccess.PortName = My.Settings.ComPort 'Set Serial Port Parameters as Current Parameters.
                 ' The rate is set here whatever the designer holds. N, 8, 1 in the status text are
                 ' the SerialPort defaults, not set here.
                 SerialPortAccess.BaudRate = 57600

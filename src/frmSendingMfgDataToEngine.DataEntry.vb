@@ -201,9 +201,7 @@ Partial Public Class frmSendingMfgDataToEngine
 
 		' Character to byte conversion variables
 		Dim c As Byte	' One character 2 hex digits  (Most Significant and Least Significant)
-		Dim d() As Byte	' Write byte array
 		Dim nibble As Byte
-		Dim b As String
 
 		Dim destIndex As Integer		 ' Write Array Buffer Index Increment
 		Dim sourceIndex As Integer
@@ -258,9 +256,6 @@ Partial Public Class frmSendingMfgDataToEngine
 			'  Translate ASCII data to bytes
 			'-------------------------------------------------------------------------------------------
 
-			d = New Byte(20000) {}
-			b = Nothing
-			nibble = 0
 
 			' The hex text starts at index 15268. With every field at or under its width, the
 			' record is 262 characters, so it fills indexes 15268 through 15791.

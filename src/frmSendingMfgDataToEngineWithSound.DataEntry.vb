@@ -85,17 +85,15 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
         System.Media.SystemSounds.Asterisk.Play()
 
         If retryButton = True Then
-            Dim iCancel As Boolean
             ' The styles are summed as numbers: YesNo (4) + OkCancel (1) = 5 gives Retry and
             ' Cancel buttons, and Critical (16) + Question (32) = 48 gives the exclamation icon.
             ' Only Cancel ends the run.
-            iCancel = MsgBox("An Error has occured during " & vbCrLf & _
+            If MsgBox("An Error has occured during " & vbCrLf & _
                                     lblTitle.Text & vbCrLf & vbCrLf & _
                                     "Logged as Error in" & vbCrLf & m_PresentState.ToString() & vbCrLf & _
                                     lblStatus.Text & vbCrLf & errorMessage, _
                                     MsgBoxStyle.YesNo + MsgBoxStyle.OkCancel + _
-                                    MsgBoxStyle.Critical + MsgBoxStyle.Question) = MsgBoxResult.Cancel
-            If iCancel = True Then
+                                    MsgBoxStyle.Critical + MsgBoxStyle.Question) = MsgBoxResult.Cancel Then
                 m_PresentState = STATE_MACHINE.CANCEL_STATE
             Else
                 m_errorMsg = ""
@@ -103,16 +101,14 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                 m_stateRetryCount = RETRY_COUNT
             End If
         Else
-            Dim iOK As Boolean
-            iOK = MsgBox("An Error has occured during " & vbCrLf & _
+            ' An OK-only box can only return Ok, even when closed with Escape, so this path always
+            ' ends in CANCEL_STATE.
+            If MsgBox("An Error has occured during " & vbCrLf & _
                                     lblTitle.Text & vbCrLf & vbCrLf & _
                                     "Logged as Error in" & vbCrLf & m_PresentState.ToString() & vbCrLf & _
                                     lblStatus.Text & vbCrLf & errorMessage, _
                                     MsgBoxStyle.OkOnly + _
-                                    MsgBoxStyle.Exclamation) = MsgBoxResult.Ok
-            ' An OK-only box can only return Ok, even when closed with Escape, so this path always
-            ' ends in CANCEL_STATE.
-            If iOK = True Then
+                                    MsgBoxStyle.Exclamation) = MsgBoxResult.Ok Then
                 m_PresentState = STATE_MACHINE.CANCEL_STATE
             End If
         End If
@@ -177,8 +173,6 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
     Private Sub MergeMfgData()
 
         Dim charCode As Byte
-        Dim arData() As Byte
-        Const MFG_BUFFER_SIZE = 20000
         Dim iBufferPointer As Integer
         Dim iDataPointer As Integer
         Dim mfgRecord As String
@@ -221,10 +215,6 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
             fieldBlock += txtCustomerName.Text.Trim.PadRight(32).Substring(0, 15)
             mfgRecord += fieldBlock.PadLeft(32, " "c)
 
-            ReDim arData(MFG_BUFFER_SIZE)
-            Dim strbuf As String = Nothing
-
-            nibble = 0
             ' Each character becomes two hex digits, so the 262 characters (see below) fill
             ' m_dataCharSet from 15268 through 15791.
             iDataPointer = 15268
@@ -314,8 +304,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
             strLineData &= vbCrLf
 
-            Dim iDeallerNum As String = My.Settings.DealerNumber()
-            strFilename = System.Windows.Forms.Application.StartupPath & "\" & iDeallerNum & ".txt"
+            strFilename = System.Windows.Forms.Application.StartupPath & "\" & My.Settings.DealerNumber() & ".txt"
             ' The line is appended to <dealer number>.txt beside the executable. The serial is
             ' incremented only after the write succeeds, so a failed write reuses the same serial
             ' on retry.

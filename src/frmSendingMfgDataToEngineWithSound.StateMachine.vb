@@ -20,7 +20,6 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
         Static sectorAttemptsLeft As Integer = 3
         Static sectorIndex As Integer = 0
         Static numberOfSectors As Integer = 0
-        Static blockCounter As Integer = 0
         Static dotCount As Integer = 0
         Static paramBlockIndex As Integer = 0
 

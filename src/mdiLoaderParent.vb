@@ -316,7 +316,7 @@ Public Class mdiLoaderParent
                         ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnSerialPort.DropDownItemClicked
         Dim idx As Integer                          'for cleaning up
         Dim itm As ToolStripItem
-        Dim sz As Size, sz16 As Size                'used to check on what list to use.
+        Dim sz As Size                              'used to check on what list to use.
 
 
         '****** Handle the Communications Window
@@ -342,13 +342,11 @@ Public Class mdiLoaderParent
             Exit Sub
         End If
 
-        sz16 = New Size(16, 16)                         'build one MenuItem for compare
-        sz = New Size
         sz = My.Settings.IconScalingSize()
 
         ' The check mark comes from the list that matches the saved icon size, so it lines up with
         ' the other menu images.
-        If sz = sz16 Then                               'set the size of the item to the list
+        If sz = New Size(16, 16) Then                               'set the size of the item to the list
             e.ClickedItem.Image = Icon16x16ImageList.Images(11)               ' otherwise, set it to the 32x32
         Else
             e.ClickedItem.Image = Icon32x32ImageList.Images(11)               'checkmark next to the selected image
@@ -367,17 +365,15 @@ Public Class mdiLoaderParent
         Dim s As String
         Dim iconList As ImageList
         Dim probePort As IO.Ports.SerialPort
-        Dim sz, sz16 As Size
+        Dim sz As Size
 
         'Be sure an auto search is always the first entry in the drop down
         itm = mnSerialPort.DropDown.Items(0)
-        sz16 = New Size(16, 16)                         'build one MenuItem for compare
-        sz = New Size
         sz = My.Settings.IconScalingSize()
 
         ' Only an exact 16x16 setting picks the small list. Any other stored size falls back to
         ' the 32x32 list.
-        If sz = sz16 Then                               'set the image list to clone
+        If sz = New Size(16, 16) Then                               'set the image list to clone
             iconList = Icon16x16ImageList                     ' then sixes list to the 32x32
         Else
             iconList = Icon32x32ImageList
@@ -492,13 +488,11 @@ Public Class mdiLoaderParent
     ''' in SizeIconButtons, which lays the strips out again.
     ''' </summary>
     Private Sub EngineSystemToolStrip_LayoutCompleted(ByVal sender As Object, ByVal e As System.EventArgs) Handles EngineSystemToolStrip.LayoutCompleted
-        Dim sz, sz16 As Size
+        Dim sz As Size
 
-        sz16 = New Size(16, 16)                         'build one MenuItem for compare
-        sz = New Size
         sz = My.Settings.IconScalingSize()
 
-        If sz = sz16 Then                               'set the image list to clone
+        If sz = New Size(16, 16) Then                               'set the image list to clone
             Call SizeIconButtons(sz, Icon16x16ImageList)                     ' then sixes list to the 32x32
         Else
             Call SizeIconButtons(sz, Icon32x32ImageList)
@@ -507,13 +501,11 @@ Public Class mdiLoaderParent
     End Sub
 
     Private Sub DealerToolStrip_LayoutCompleted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DealerToolStrip.LayoutCompleted
-        Dim sz, sz16 As Size
+        Dim sz As Size
 
-        sz16 = New Size(16, 16)                         'build one MenuItem for compare
-        sz = New Size
         sz = My.Settings.IconScalingSize()
 
-        If sz = sz16 Then                               'set the image list to clone
+        If sz = New Size(16, 16) Then                               'set the image list to clone
             Call SizeIconButtons(sz, Icon16x16ImageList)                     ' then sixes list to the 32x32
         Else
             Call SizeIconButtons(sz, Icon32x32ImageList)
